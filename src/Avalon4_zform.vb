@@ -10,8 +10,8 @@ Public Class Avalon4_zform
 
   Private Sub Avalon4_zform_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-    Me.BackgroundImage = New System.Drawing.Bitmap(Application.StartupPath & "\AvalonGraphics\background.jpg")
-    PictureBox3.Image = New System.Drawing.Bitmap(Application.StartupPath & "\AvalonGraphics\mover.jpg")
+    Me.BackgroundImage = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\AvalonGraphics\background.jpg"))
+    PictureBox3.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\AvalonGraphics\mover.jpg"))
 
     Me.Text = " Clean Startup 1.07"
 
@@ -170,7 +170,7 @@ Public Class Avalon4_zform
 
       If CheckFile(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg") Then
         ItemNum = ItemNum + 1
-        ImageList1.Images.Add(GoodName.ToString, Image.FromFile(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg"))
+        ImageList1.Images.Add(GoodName.ToString, Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg")))
         ListView1.Items.Add(GoodName, GoodName.ToString)
         If GetSet("LANG-CHOOSEN") <> "Yes" Then
 
@@ -670,7 +670,7 @@ Public Class Avalon4_zform
         Panel6next.Text = GetTranslate(True, "COMMON", "NEXTBUTTON")
         IsNewVersionFound = X.Split("|")(3)
         NewVersionFileSize = X.Split("|")(4)
-        PictureBox1.Image = New System.Drawing.Bitmap(Application.StartupPath & "\AvalonGraphics\update1.jpg")
+        PictureBox1.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\AvalonGraphics\update1.jpg"))
       End If
 
       SaveSet("RECENT-UPDATE", UnixTime(Date.UtcNow).ToString)
@@ -703,7 +703,7 @@ Public Class Avalon4_zform
 
 	Sub Panel9run()
 
-		PictureBox2.Image = New System.Drawing.Bitmap(Application.StartupPath & "\AvalonGraphics\register2.jpg")
+		PictureBox2.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\AvalonGraphics\register2.jpg"))
 
 		Label25.Text = GetTranslate(True, "BUY", "BUY-NOW-TITLE")
 

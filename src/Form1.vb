@@ -803,7 +803,7 @@ SKIPPER:
         Else
             ProcessPopups.Interval = 10000
         End If
-        Me.BackgroundImage = Image.FromFile(Application.StartupPath & "\background.jpg")
+        Me.BackgroundImage = Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\background.jpg"))
         ' AppliedDPI 120 is 125% scaling, and both sizes are scaled by 1.25: 780 × 1.25 = 975 and
         ' 520 × 1.25 = 650.
         If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", "AppliedDPI", "0") = "120" Then
