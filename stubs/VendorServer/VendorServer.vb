@@ -30,6 +30,7 @@ Module VendorServer
     Private Sub Serve(ByVal Stream As NetworkStream)
         Dim Reader As New StreamReader(Stream, Encoding.ASCII)
         Dim RequestLine As String = Reader.ReadLine()
+        If RequestLine Is Nothing Then Return
         Do While Len(Reader.ReadLine()) > 0
         Loop
         Dim Target As New Uri(New Uri("http://localhost"), RequestLine.Split(" "c)(1))
