@@ -96,7 +96,7 @@ Public Class Sandbox
         For Launch As Integer = 1 To Launched
             Assert.DoesNotContain("Exception", File.ReadAllText(Output(Launch)))
         Next
-        Directory.Delete(Root, True)
+        If Environment.GetEnvironmentVariable("KEEP_SANDBOX") Is Nothing Then Directory.Delete(Root, True)
     End Sub
 
     Public Shared Sub Shell(ByVal Command As String)
@@ -134,8 +134,12 @@ Public Class Sandbox
     End Function
 
     Public Shared Sub Click(ByVal Pattern As String, Optional ByVal X As Integer = 4, Optional ByVal Y As Integer = 4, Optional ByVal Times As Integer = 1)
-        Assert.True(Shown(Pattern), "no window " & Pattern)
-        Capture("xdotool", "mousemove --window " & Windows(Pattern).Last() & " " & X & " " & Y & " click --repeat " & Times & " --delay 80 1")
+        Dim Id As String = Nothing
+        Assert.True(WaitUntil(Function()
+                                  Id = Windows(Pattern).LastOrDefault()
+                                  Return Id IsNot Nothing
+                              End Function, 30), "no window " & Pattern)
+        Capture("xdotool", "mousemove --window " & Id & " " & X & " " & Y & " click --repeat " & Times & " --delay 80 1")
         Threading.Thread.Sleep(500)
     End Sub
 
@@ -151,6 +155,25 @@ Public Class Sandbox
 #End Region
 
 #Region "registry and INI files as the program keeps them"
+    ''' <summary>Sets the install time, kept encrypted as the program keeps it, to Days ago.</summary>
+    Public Sub SetInstallTime(ByVal Days As Integer)
+        Dim Seconds As String = CLng((Date.UtcNow.AddDays(-Days) - New Date(1970, 1, 1)).TotalSeconds).ToString()
+        Using Cipher As New System.Security.Cryptography.TripleDESCryptoServiceProvider, Hash As New System.Security.Cryptography.MD5CryptoServiceProvider
+            Cipher.Key = Hash.ComputeHash(Encoding.ASCII.GetBytes("default"))
+            Cipher.IV = New Byte() {&HF0, &H3, &H2D, &H1D, 0, &H4C, &HAD, &H3B}
+            Dim Plain As Byte() = Encoding.ASCII.GetBytes(Seconds)
+            SetValue(True, "Software\Milerex.com", "clesta", Convert.ToBase64String(Cipher.CreateEncryptor().TransformFinalBlock(Plain, 0, Plain.Length)))
+        End Using
+    End Sub
+
+    Public Shared Function Now() As Long
+        Return CLng((Date.UtcNow - New Date(1970, 1, 1)).TotalSeconds)
+    End Function
+
+    Public Shared Function Running(ByVal Pattern As String) As Boolean
+        Return Capture("pgrep", "-f """ & Pattern & """").Length > 0
+    End Function
+
     Private Function KeyFile(ByVal LocalMachine As Boolean, ByVal Key As String) As String
         Dim Store As String = If(LocalMachine, Path.Combine(Root, "machine", "LocalMachine"), Path.Combine(Home, ".mono", "registry", "CurrentUser"))
         Return Path.Combine(Store, Key.ToLowerInvariant().Replace("\", "/"), "values.xml")
