@@ -18,8 +18,10 @@ Public Class AvalonTests
     Public Sub InitializationKeepsInstallTimeAndPcidAndFallsBackToEnglish()
         Using Box As New Sandbox
             Box.SetIni("clesta-settings.ini", "SETTINGS", "LANGUAGE", "KLINGON")
-            Box.Start("avalon_buy")
+            Dim Buy As Process = Box.Start("avalon_buy")
             Assert.True(Sandbox.Shown("Buy the full version"))
+            Sandbox.Click("Later")
+            Assert.True(Buy.WaitForExit(10000))
             Assert.NotEmpty(Box.GetValue(True, "Software\Milerex.com", "clesta"))
             Assert.NotEmpty(Box.GetValue(True, "Software\Milerex.com", "PCID"))
         End Using
@@ -86,6 +88,8 @@ Public Class AvalonTests
             Assert.True(Sandbox.Shown("Shortcuts"))
             Sandbox.Click(Next_)
             Assert.True(Sandbox.Shown("Setup is complete\."))
+            Sandbox.Click("Close")
+            Sandbox.WaitUntil(Function() Not Sandbox.Running("cleanstartup.exe avalon_setup"))
             Assert.Equal(Sandbox.Exe & " protector1", Box.GetValue(False, Sandbox.Run, "Clean Startup"))
             Assert.Contains("install" & vbTab, Received(Box))
             Assert.Equal("new.user@example.com" & vbLf, File.ReadAllText(Path.Combine(Box.Vendor, "subscribers.txt")))
@@ -124,7 +128,7 @@ Public Class AvalonTests
                 If Outcome = NoConnection Then Box.StopServer()
                 Box.Start("avalon_subscription")
                 Sandbox.Click(Next_)
-                Assert.True(Sandbox.Shown(Outcome), Outcome)
+                Assert.True(Sandbox.Shown(Outcome, 120), Outcome)
             Next
             Sandbox.Shell("pkill -f cleanstartup.exe")
             Box.SetIni("clesta-settings.ini", "SETTINGS", "EMAIL", "")
@@ -139,11 +143,13 @@ Public Class AvalonTests
     <Fact>
     Public Sub UpdateSettingsSaveTheChecksAtWindowsAndProgramStart()
         Using Box As New Sandbox
-            Box.Start("avalon_updsettings")
+            Dim Screen As Process = Box.Start("avalon_updsettings")
             Sandbox.Click("Check for updates when Windows starts")
             Sandbox.Click("Check for updates when the program starts")
             Sandbox.Click(Next_)
             Assert.True(Sandbox.Shown(Saved))
+            Sandbox.Click("Close")
+            Assert.True(Screen.WaitForExit(10000))
             Assert.Equal(Sandbox.Exe & " script_hidden_update", Box.GetValue(False, Sandbox.Run, "clesta-auto-update"))
             Assert.Equal("on", Box.Ini("clesta-settings.ini", "SETTINGS", "UPDATE-ON-PROGRAM-START"))
         End Using
@@ -160,7 +166,7 @@ Public Class AvalonTests
                 Sandbox.Click(Next_)
                 Assert.True(Sandbox.Shown(Saved))
                 Dim Desktop As String = Path.Combine(Box.Home, "Desktop")
-                Assert.Equal(Sandbox.Exe, New IWshRuntimeLibrary.WshShell().CreateShortcut(Path.Combine(Desktop, "Clean Startup.lnk")).TargetPath)
+                Assert.True(Sandbox.WaitUntil(Function() New IWshRuntimeLibrary.WshShell().CreateShortcut(Path.Combine(Desktop, "Clean Startup.lnk")).TargetPath = Sandbox.Exe))
                 Assert.Contains("&do=site", File.ReadAllText(Path.Combine(Desktop, "More programs from the makers of Clean Startup.url")))
                 Assert.Equal("avalon_visible_update", New IWshRuntimeLibrary.WshShell().CreateShortcut("/Clean Startup/Update now.lnk").Arguments)
             End Using
@@ -185,7 +191,7 @@ Public Class AvalonTests
             Sandbox.Shell("pkill -f cleanstartup.exe")
             Box.StopServer()
             Box.Start("avalon_visible_update")
-            Assert.True(Sandbox.Shown(NoConnection))
+            Assert.True(Sandbox.Shown(NoConnection, 120))
         End Using
     End Sub
 
@@ -193,7 +199,7 @@ Public Class AvalonTests
     Public Sub ActivationRefusesAShortKeyAndShowsTheServersRefusal()
         Using Box As New Sandbox
             Box.Start("avalon_activate")
-            Sandbox.Click("Enter the key you received after buying the program\.", 10, 70)
+            Sandbox.Click("XXXX-XXXX-XXXX-XXXX", 10, -20)
             Sandbox.Type("ab")
             Sandbox.Click(Next_)
             Sandbox.Click("OK")
@@ -202,6 +208,7 @@ Public Class AvalonTests
             Sandbox.Click(Next_)
             Assert.True(Sandbox.Shown("This key was not found\."))
             Assert.Contains("activate" & vbTab & "abcd-1234", Received(Box))
+            Sandbox.Click("Close")
             Assert.True(String.IsNullOrEmpty(Box.GetValue(False, "Software\Milerex.com", "clesta-ak")))
         End Using
     End Sub

@@ -44,9 +44,19 @@ Public Class Sandbox
         File.WriteAllText(Path.Combine(Vendor, "settings.ini"), "VERSION=" & Version & vbLf & "DATE=05/11/26" & vbLf & "FILE=" & FileName & vbLf)
     End Sub
 
+    ''' <summary>The vendor's server stops answering: its port, kept so that start.sh starts no other, closes each connection.</summary>
     Public Sub StopServer()
-        If Not Server.HasExited Then Server.Kill()
+        If Server.HasExited Then Return
+        Server.Kill()
         Server.WaitForExit()
+        Dim Dead As New TcpListener(IPAddress.Loopback, Port)
+        Dead.Start()
+        Dim Closer As New Threading.Thread(Sub()
+                                               Do
+                                                   Dead.AcceptTcpClient().Close()
+                                               Loop
+                                           End Sub) With {.IsBackground = True}
+        Closer.Start()
     End Sub
 
     Private Function CanConnect() As Boolean
@@ -65,6 +75,7 @@ Public Class Sandbox
         Dim Info As New ProcessStartInfo("bash", "-c ""exec bash '" & Path.Combine(Repo, "start.sh") & "' " & Argument & " > '" & Output(Launched) & "' 2>&1""")
         Info.UseShellExecute = False
         Info.EnvironmentVariables("HOME") = Home
+        Info.EnvironmentVariables("LANG") = "en_US.UTF-8"
         Info.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(Root, "machine")
         Info.EnvironmentVariables("VENDOR_PORT") = Port.ToString()
         Info.EnvironmentVariables("VENDOR_DATA") = Vendor
