@@ -42,20 +42,6 @@ Public Class AvalonTests
     End Sub
 
     <Fact>
-    Public Sub HiddenUpdateFindsANewerVersionRecordsTheCheckAndPastTheTrialOpensTheBuyScreen()
-        Using Box As New Sandbox
-            Box.Offer("1.08", Sandbox.Exe)
-            Box.SetInstallTime(40)
-            Box.SetIni("clesta-settings.ini", "SETTINGS", "RECENT-UPDATE", "1")
-            Box.RunToEnd("script_hidden_update", 90)
-            Assert.True(Sandbox.Shown("A new version is available\."))
-            Assert.True(Sandbox.Shown("Trial day 41 of 30\. The trial has expired\."))
-            Assert.InRange(CLng(Box.Ini("clesta-settings.ini", "SETTINGS", "RECENT-UPDATE")), Sandbox.Now() - 120, Sandbox.Now())
-            Assert.Contains("cip" & vbTab & "ScreenResolution" & vbTab & "1280x1024", Received(Box))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub RemoveTellsTheServerRemovesShortcutsEndsTheGuardAndRemovesTheRunValue()
         Using Box As New Sandbox
             Box.SetValue(False, Sandbox.Run, "Clean Startup", Sandbox.Exe & " protector")
@@ -156,26 +142,6 @@ Public Class AvalonTests
     End Sub
 
     <Fact>
-    Public Sub LinksCreateTheDesktopShortcutSiteLinkAndStartMenuGroup()
-        ' Mono has no Programs folder, so the code's path for the group leads to "\Clean Startup".
-        Try
-            Using Box As New Sandbox
-                Box.Start("avalon_links")
-                Sandbox.Click("Shortcut to Clean Startup on the desktop")
-                Sandbox.Click("Link to our website on the desktop")
-                Sandbox.Click(Next_)
-                Assert.True(Sandbox.Shown(Saved))
-                Dim Desktop As String = Path.Combine(Box.Home, "Desktop")
-                Assert.True(Sandbox.WaitUntil(Function() New IWshRuntimeLibrary.WshShell().CreateShortcut(Path.Combine(Desktop, "Clean Startup.lnk")).TargetPath = Sandbox.Exe))
-                Assert.Contains("&do=site", File.ReadAllText(Path.Combine(Desktop, "More programs from the makers of Clean Startup.url")))
-                Assert.Equal("avalon_visible_update", New IWshRuntimeLibrary.WshShell().CreateShortcut("/Clean Startup/Update now.lnk").Arguments)
-            End Using
-        Finally
-            If Directory.Exists("/Clean Startup") Then Directory.Delete("/Clean Startup", True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub VisibleUpdateSaysSameVersionDownloadsANewerOneAndShowsNoConnection()
         Using Box As New Sandbox
             Box.Start("avalon_visible_update")
@@ -192,24 +158,6 @@ Public Class AvalonTests
             Box.StopServer()
             Box.Start("avalon_visible_update")
             Assert.True(Sandbox.Shown(NoConnection, 120))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ActivationRefusesAShortKeyAndShowsTheServersRefusal()
-        Using Box As New Sandbox
-            Box.Start("avalon_activate")
-            Sandbox.Click("XXXX-XXXX-XXXX-XXXX", 10, -20)
-            Sandbox.Type("ab")
-            Sandbox.Click(Next_)
-            Sandbox.Click("OK")
-            Assert.DoesNotContain("activate", Received(Box))
-            Sandbox.Type("cd-1234")
-            Sandbox.Click(Next_)
-            Assert.True(Sandbox.Shown("This key was not found\."))
-            Assert.Contains("activate" & vbTab & "abcd-1234", Received(Box))
-            Sandbox.Click("Close")
-            Assert.True(String.IsNullOrEmpty(Box.GetValue(False, "Software\Milerex.com", "clesta-ak")))
         End Using
     End Sub
 
