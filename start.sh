@@ -7,7 +7,7 @@ here=$(cd "$(dirname "$0")" && pwd)
 out="$here/src/bin/Debug/net48"
 vendor="$here/stubs/VendorServer/bin/Debug/net48/VendorServer.exe"
 if [ ! -f "$out/cleanstartup.exe" ] || [ ! -f "$vendor" ] || [ -n "$(find "$here/src" "$here/stubs" -newer "$out/cleanstartup.exe" \
-     \( -name '*.vb' -o -name '*.vbproj' -o -name '*.resx' -o -name '*.ini' -o -name '*.jpg' \) -not -path '*/obj/*' -print -quit)" ]; then
+     \( -name '*.vb' -o -name '*.vbproj' -o -name '*.resx' -o -name '*.ini' -o -name '*.jpg' \) -not -path '*/obj/*' -not -path '*/bin/*' -not -path '*/data/*' -print -quit)" ]; then
   dotnet build "$here/src/CleanStartup.vbproj" >&2
   dotnet build "$here/stubs/VendorServer/VendorServer.vbproj" >&2
 fi

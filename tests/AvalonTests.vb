@@ -42,6 +42,20 @@ Public Class AvalonTests
     End Sub
 
     <Fact>
+    Public Sub HiddenUpdateFindsANewerVersionRecordsTheCheckAndPastTheTrialOpensTheBuyScreen()
+        Using Box As New Sandbox
+            Box.Offer("1.08", Sandbox.Exe)
+            Box.SetInstallTime(40)
+            Box.SetIni("clesta-settings.ini", "SETTINGS", "RECENT-UPDATE", (Sandbox.Now() - 86400).ToString())
+            Box.RunToEnd("script_hidden_update", 90)
+            Assert.True(Sandbox.Shown("A new version is available\."))
+            Assert.True(Sandbox.Shown("Trial day 41 of 30\. The trial has expired\."))
+            Assert.InRange(CLng(Box.Ini("clesta-settings.ini", "SETTINGS", "RECENT-UPDATE")), Sandbox.Now() - 120, Sandbox.Now())
+            Assert.Contains("cip" & vbTab & "ScreenResolution" & vbTab & "1280x1024", Received(Box))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RemoveTellsTheServerRemovesShortcutsEndsTheGuardAndRemovesTheRunValue()
         Using Box As New Sandbox
             Box.SetValue(False, Sandbox.Run, "Clean Startup", Sandbox.Exe & " protector")
@@ -142,6 +156,28 @@ Public Class AvalonTests
     End Sub
 
     <Fact>
+    Public Sub LinksRemoveTheOldOnesAndCreateTheChosenDesktopShortcutAndStartMenuGroup()
+        ' Mono has no Programs folder, so the code's path for the group leads to "\Clean Startup".
+        Try
+            Using Box As New Sandbox
+                Dim Desktop As String = Path.Combine(Box.Home, "Desktop")
+                Dim SiteLink As String = Path.Combine(Desktop, "More programs from the makers of Clean Startup.url")
+                Directory.CreateDirectory(Desktop)
+                File.WriteAllText(SiteLink, "old")
+                Box.Start("avalon_links")
+                Sandbox.Click("Link to our website on the desktop")
+                Sandbox.Click(Next_)
+                Assert.True(Sandbox.Shown(Saved))
+                Assert.False(File.Exists(SiteLink))
+                Assert.Equal(Sandbox.Exe, New IWshRuntimeLibrary.WshShell().CreateShortcut(Path.Combine(Desktop, "Clean Startup.lnk")).TargetPath)
+                Assert.Equal("avalon_visible_update", New IWshRuntimeLibrary.WshShell().CreateShortcut("/Clean Startup/Update now.lnk").Arguments)
+            End Using
+        Finally
+            If Directory.Exists("/Clean Startup") Then Directory.Delete("/Clean Startup", True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub VisibleUpdateSaysSameVersionDownloadsANewerOneAndShowsNoConnection()
         Using Box As New Sandbox
             Box.Start("avalon_visible_update")
@@ -158,6 +194,27 @@ Public Class AvalonTests
             Box.StopServer()
             Box.Start("avalon_visible_update")
             Assert.True(Sandbox.Shown(NoConnection, 120))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ActivationRefusesAShortKeyAndShowsTheServersRefusal()
+        Const KeyBox As String = "XXXX-XXXX-XXXX-XXXX" ' the key's pattern, 20 pixels below the text box
+        Using Box As New Sandbox
+            Dim Activation As Process = Box.Start("avalon_activate")
+            Sandbox.Click(KeyBox, 300, -20)
+            Sandbox.Type("ab")
+            Sandbox.Click(Next_)
+            Sandbox.Click("OK")
+            Assert.DoesNotContain("activate", Received(Box))
+            Sandbox.Click(KeyBox, 300, -20)
+            Sandbox.Type("cd-1234")
+            Sandbox.Click(Next_)
+            Assert.True(Sandbox.Shown("This key was not found\."))
+            Assert.Contains("activate" & vbTab & "abcd-1234", Received(Box))
+            Sandbox.Click("Close")
+            Assert.True(Activation.WaitForExit(10000))
+            Assert.True(String.IsNullOrEmpty(Box.GetValue(False, "Software\Milerex.com", "clesta-ak")))
         End Using
     End Sub
 

@@ -7,7 +7,7 @@ Imports System.Xml.Linq
 
 ''' <summary>
 ''' One user's machine for one test: its own HOME (HKEY_CURRENT_USER, settings, Desktop), its own
-''' HKEY_LOCAL_MACHINE store, its own vendor-server stand-in and a BROWSER that records addresses.
+''' HKEY_LOCAL_MACHINE store and its own vendor-server stand-in.
 ''' The program is started through start.sh, as its users start it, on the Xvfb display of the run.
 ''' </summary>
 Public Class Sandbox
@@ -20,7 +20,6 @@ Public Class Sandbox
     Public ReadOnly Home As String = Path.Combine(Root, "home")
     Public ReadOnly Settings As String = Path.Combine(Home, ".config", "clesta")
     Public ReadOnly Vendor As String = Path.Combine(Root, "vendor")
-    Public ReadOnly Browsed As String = Path.Combine(Root, "browsed.txt")
     Private ReadOnly Port As Integer
     Private ReadOnly Server As Process
     Private Launched As Integer
@@ -28,8 +27,6 @@ Public Class Sandbox
     Public Sub New()
         Directory.CreateDirectory(Vendor)
         Directory.CreateDirectory(Settings)
-        File.WriteAllText(Path.Combine(Root, "browser.sh"), "#!/bin/sh" & vbLf & "echo ""$1"" >> " & Browsed & vbLf)
-        Shell("chmod +x " & Path.Combine(Root, "browser.sh"))
         Offer("1.07", Exe)
         Dim Probe As New TcpListener(IPAddress.Loopback, 0)
         Probe.Start()
@@ -79,7 +76,6 @@ Public Class Sandbox
         Info.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(Root, "machine")
         Info.EnvironmentVariables("VENDOR_PORT") = Port.ToString()
         Info.EnvironmentVariables("VENDOR_DATA") = Vendor
-        Info.EnvironmentVariables("BROWSER") = Path.Combine(Root, "browser.sh")
         Return Process.Start(Info)
     End Function
 
