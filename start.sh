@@ -15,7 +15,7 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:${XVFB_DISPLAY:-77}
   xdpyinfo >/dev/null 2>&1 || { Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
 fi
-export MONO_IOMAP=all MONO_PATH="$out"
+export MONO_IOMAP=all MONO_PATH="$out" FONTCONFIG_FILE="$here/stubs/fonts.conf"
 # What every Windows has and the code opens: the Run-type keys and the Desktop folder.
 hkcu="$HOME/.mono/registry/CurrentUser/software/microsoft/windows/currentversion"
 hklm="${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/microsoft/windows/currentversion"

@@ -30,7 +30,7 @@ Public Class MainWindowTests
             Decide(Box, 2, Quoted, "APPROVED")
             Box.StartMainWindow()
             ' Rejected, unknown and approved, one row each.
-            For Each Row In {Tuple.Create(116, "Plain", Plain), Tuple.Create(178, "Runner", Library), Tuple.Create(240, "Quoted", Quoted)}
+            For Each Row In {Tuple.Create(108, "Plain", Plain), Tuple.Create(167, "Runner", Library), Tuple.Create(226, "Quoted", Quoted)}
                 Sandbox.DoubleClick(Hint, 60, Row.Item1)
                 Assert.True(Sandbox.Shown(Row.Item2, 10), Row.Item2)
                 Assert.True(Sandbox.Shown(Text.RegularExpressions.Regex.Escape(Row.Item3.ToLowerInvariant())), Row.Item3)
@@ -47,7 +47,7 @@ Public Class MainWindowTests
             Box.StartMainWindow()
             Assert.Equal(Sandbox.Exe.ToLowerInvariant(), Box.Ini("system.ini", "ITEM_1", "VALUE"))
             Assert.Equal("APPROVED", Box.Ini("system.ini", "ITEM_1", "STATUS"))
-            Sandbox.DoubleClick(Hint, 60, 116)
+            Sandbox.DoubleClick(Hint, 60, 108)
             Sandbox.Click("Apply")
             Assert.Equal("1", Box.Ini("system.ini", "INFORMATION", "COUNT"))
             Sandbox.Click("Delete")
@@ -59,11 +59,11 @@ Public Class MainWindowTests
             Assert.Equal({Tool.ToLowerInvariant(), "DELETED", "YES", "starts twice", "NO"},
                          {"VALUE", "STATUS", "STOP_IF_RUNNING", "COMMENTS", "ADMIN"}.Select(Function(K) Box.Ini("system.ini", "ITEM_2", K)))
             ' Now in the rejected group: a new choice left with Back is not saved, one applied updates the item.
-            Sandbox.DoubleClick(Hint, 60, 116)
+            Sandbox.DoubleClick(Hint, 60, 108)
             Sandbox.Click("Approve")
             Sandbox.Click("Back")
             Assert.Equal("DELETED", Box.Ini("system.ini", "ITEM_2", "STATUS"))
-            Sandbox.DoubleClick(Hint, 60, 116)
+            Sandbox.DoubleClick(Hint, 60, 108)
             Sandbox.Click("Approve")
             Sandbox.Click("Apply")
             Assert.True(Sandbox.WaitUntil(Function() Box.Ini("system.ini", "ITEM_2", "STATUS") = "APPROVED"))
@@ -122,7 +122,7 @@ Public Class MainWindowTests
             Sandbox.Click("History")
             ' Newest first: the shortcut, the missing program, then the registry entry.
             For Each Row In {3, 2, 1}
-                Sandbox.DoubleClick("Deleted entries, newest first\. Select one to restore it\.", 200, 110 + 16 * (3 - Row))
+                Sandbox.DoubleClick("Deleted entries, newest first\. Select one to restore it\.", 200, 104 + 16 * (3 - Row))
                 Sandbox.Click("Yes")
                 Sandbox.Click("OK")
             Next
