@@ -591,7 +591,7 @@ Module Avalon4_core
             If IsDataSent = "No" Then
                 jMdata = ReadINI("ERROR" & lngX.ToString, "MYID", ErFile, "")
                 jMmessage = ReadINI("ERROR" & lngX.ToString, "SYSMESSAGE", ErFile, "")
-                If InStr(Talk2server("errors", jMdata & "&details2=" & jMmessage), "=ok=") > 0 Then WriteINI("ERROR" & lngX.ToString, "SENT", "Yes", ErFile)
+                If InStr(Talk2server("errors", jMdata & "&details2=" & Uri.EscapeDataString(jMmessage)), "=ok=") > 0 Then WriteINI("ERROR" & lngX.ToString, "SENT", "Yes", ErFile)
             End If
         Next
     End Sub
@@ -600,11 +600,11 @@ Module Avalon4_core
 
 #Region "initialize shared data"
     Public Sub Initialize_Avalon_System()
+        sf.XXX = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\clesta"
         sf.InstalledForSec = InstallationTime()
         sf.PCID = GetPCID()
         sf.UserName = Environment.UserName
 
-        sf.XXX = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\clesta"
         Try
             If Not CheckFolder(sf.XXX) Then My.Computer.FileSystem.CreateDirectory(sf.XXX)
         Catch ex As Exception
@@ -638,7 +638,7 @@ Module Avalon4_core
         If Not CheckFile(Application.StartupPath & "\AvalonLanguages\" & sf.LanguageName & ".ini") Then sf.LanguageName = "ENGLISH"
         If Not CheckFile(Application.StartupPath & "\AvalonLanguages\English.ini") Then
             MsgBox("No English interface found. Reinstall program.", MsgBoxStyle.Critical, "Clean Startup")
-            Application.Exit()
+            End
         End If
         If ReadINI("CHARSET", "RIGHT2LEFT", Application.StartupPath & "\AvalonLanguages\" & sf.LanguageName & ".ini", "") = "1" Then
             sf.Right2left = True

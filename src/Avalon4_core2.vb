@@ -7,7 +7,7 @@ Module Avalon4_core2
             registrykey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(
             "Software\Microsoft\Windows\CurrentVersion\Run", True)
             ' Each logon of this user then starts this executable with argument protector1.
-            registrykey.SetValue("Clean Startup", Application.ExecutablePath & " protector1")
+            registrykey.SetValue("Clean Startup", """" & Application.ExecutablePath & """ protector1")
             registrykey.Close()
         Catch Ex As Exception
             RecordError("ERROR_INSTALL_AUTOLOAD", Ex.Message.ToString)
@@ -23,8 +23,8 @@ Module Avalon4_core2
             Dim registrykey As Microsoft.Win32.RegistryKey
             registrykey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(
             "Software\Microsoft\Windows\CurrentVersion\Run", True)
-            ' Throws, and so records the error, when no such value exists.
-            registrykey.DeleteValue("Clean Startup")
+            ' No such value is no error.
+            registrykey.DeleteValue("Clean Startup", False)
             registrykey.Close()
         Catch Ex As Exception
             RecordError("ERROR_UNINSTALL_AUTOLOAD", Ex.Message.ToString)

@@ -342,7 +342,7 @@ Public Class Avalon4_zform
   Private Sub Panel4next_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel4next.Click
 
     If CheckBox1.Checked Then
-      My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", "clesta-auto-update", Application.ExecutablePath & " script_hidden_update")
+      My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", "clesta-auto-update", """" & Application.ExecutablePath & """ script_hidden_update")
     Else
       My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run", "clesta-auto-update", "")
     End If
@@ -545,19 +545,21 @@ Public Class Avalon4_zform
 
     Dim NewFile As String = System.IO.Path.GetTempFileName
     Try
+      IO.File.Delete(NewFile)
       AddHandler _WebClient.DownloadFileCompleted, AddressOf _DownloadFileCompleted
       AddHandler _WebClient.DownloadProgressChanged, AddressOf _DownloadProgressChanged
       _WebClient.DownloadFileAsync(New Uri(IsNewVersionFound), NewFile & ".exe")
       IsNewVersionFound = NewFile & ".exe"
     Catch ex As Exception
       RecordError("FAILED_DOWNLOAD_UPDATE", ex.Message.ToString)
+      Panel888run("")
     End Try
 
   End Sub
 
   Private Sub _DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
 
-    If (Not e.Cancelled) And CLng(NewVersionFileSize) = My.Computer.FileSystem.GetFileInfo(IsNewVersionFound).Length Then
+    If (Not e.Cancelled) AndAlso e.Error Is Nothing AndAlso CLng(NewVersionFileSize) = My.Computer.FileSystem.GetFileInfo(IsNewVersionFound).Length Then
 
       Panel7run()
 

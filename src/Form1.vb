@@ -25,6 +25,7 @@ Public Class Form1
     ''' structure; cbFileInfo must be Marshal.SizeOf of that structure.
     ''' </summary>
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfo" (ByVal pszPath As String, ByVal dwFileAttributes As Int32, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Int32, ByVal uFlags As Int32) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' Flags are combined with Or. SHGFI_ICON Or SHGFI_SMALLICON = 257 asks for the small list icon
     ''' used by AddImages. SHGFI_ICON alone (256, with large = 0) gives the large icon shown in the
@@ -105,8 +106,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Counters and "}"-joined name lists filled by ReadStartRecords. ProcessPopups_TICKER empties
-    ''' them one balloon at a time. ReadStartRecords adds to them without resetting, so they carry
-    ''' over between protector rescans until the popups drain them.
+    ''' them one balloon at a time, and clears a list once its count is drained, so the next
+    ''' protector rescan starts a fresh list.
     ''' </summary>
     Dim TotalUnknown As Integer = 0
     Dim UnknownList As String = ""
@@ -271,6 +272,7 @@ Public Class Form1
                                 RegShell2.DeleteValue(SDatabase(i).ItemName, True)
                                 RegShell2.Close()
                             Catch ex As Exception
+                                If RegShell2 IsNot Nothing Then RegShell2.Close()
                                 Flagis = False
                                 TotalErrors = TotalErrors + 1
                                 ErrorsList = ErrorsList & SDatabase(i).ItemName & ": " & GetTranslate(False, "BODY", "FAILED2DELETE") & vbCrLf & vbCrLf & ex.Message & "}"
@@ -393,6 +395,7 @@ Public Class Form1
                     TempStr = regShell.GetValue(RecordName)
                 Catch ex As Exception
                     RecordError("ERROR3", ex.Message.ToString)
+                    TempStr = ""
                 End Try
                 ' The untouched string is kept for OriginalCommandLine, so restore writes back
                 ' exactly what was there.
@@ -644,7 +647,7 @@ SKIPPER:
         If Len(GetSet("BROKEN")) = 0 Then
             If Len(OriginalFileExists) = 0 Then
                 If My.Application.CommandLineArgs.Count = 0 Then
-                    If MsgBox(GetTranslate(False, "BODY", "BROKEN") & vbCrLf & vbCrLf & ItemPath & vbCrLf & ItemValue, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+                    If MsgBox(GetTranslate(False, "BODY", "BROKEN") & vbCrLf & vbCrLf & ItemPath & vbCrLf & ItemValue, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                         'delete broken
                         If InStr(ItemPath, "HKEY_", CompareMethod.Binary) > 0 Then
                             Try
@@ -771,6 +774,7 @@ SKIPPER:
             Dim hImg As IntPtr = SHGetFileInfo(strFileName, _
                0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_SMALLICON)
             bmp = Icon.FromHandle(shfi.hIcon).ToBitmap()
+            DestroyIcon(shfi.hIcon)
             ImageList1.Images.Add(strFileName.ToString, bmp)
         Catch ex As Exception
             RecordError("ERROR8", ex.Message.ToString)
@@ -974,6 +978,7 @@ ReadItAgain:
                             , 0, ICONinfo, Marshal.SizeOf(ICONinfo), SHGFI_ICON)
 
                     PictureBox1.Image = Icon.FromHandle(ICONinfo.hIcon).ToBitmap()
+                    DestroyIcon(ICONinfo.hIcon)
                 Catch ex As Exception
                     RecordError("ERROR9", ex.Message.ToString)
                 End Try
@@ -1095,6 +1100,7 @@ ReadItAgain:
                     NotifyIcon1.BalloonTipText = GetTranslate(False, "BODY", "UNKNOWNITEM")
                     TotalUnknown = TotalUnknown - 1
                 End If
+                If TotalUnknown = 0 Then UnknownList = ""
             Else
                 If TotalDeleted > 0 Then
                     If TotalDeleted > 3 Then
@@ -1109,6 +1115,7 @@ ReadItAgain:
                         NotifyIcon1.BalloonTipText = GetTranslate(False, "BODY", "DELETEDITEM")
                         TotalDeleted = TotalDeleted - 1
                     End If
+                    If TotalDeleted = 0 Then DeletedList = ""
                 Else
                     If TotalErrors > 0 Then
                         If TotalErrors > 3 Then
@@ -1123,6 +1130,7 @@ ReadItAgain:
                             NotifyIcon1.BalloonTipText = KORNEVO(TotalErrors - 1)
                             TotalErrors = TotalErrors - 1
                         End If
+                        If TotalErrors = 0 Then ErrorsList = ""
                     Else
                         If Remind2reboot > 0 Then
                             ' "A.EXE}B.EXE}" becomes "A.EXE, B.EXE, " and cutting the last two
@@ -1133,6 +1141,7 @@ ReadItAgain:
                             NotifyIcon1.BalloonTipTitle = GetTranslate(False, "BODY", "REBOOTREMINDER")
                             NotifyIcon1.BalloonTipText = Replace(GetTranslate(False, "BODY", "REBOOTREMINDER2"), "%X%", Remind2rebootList)
                             Remind2reboot = 0
+                            Remind2rebootList = ""
                         End If
                     End If
                 End If
@@ -1284,6 +1293,7 @@ ReadItAgain:
                 End If
                 OkaySTR = MsgBox(GetTranslate(False, "BODY", "AREUSURE") & vbCrLf & vbCrLf & ItemValue, MsgBoxStyle.YesNo + MsgBoxStyle.Information)
                 If OkaySTR = vbYes Then
+                    OkayToRecovery = True
                     ' ItemPath here holds VALUE, the resolved program path. When it is missing,
                     ' the message is shown and the remaining selected rows are not processed.
                     If Not CheckFile(ItemPath) Then
@@ -1314,6 +1324,7 @@ ReadItAgain:
                                 regShell = regKeyLM.OpenSubKey(Path3str, True)
                             End If
                             regShell.SetValue(RecordNameStr, ItemValue)
+                            regShell.Close()
                         Catch ex As Exception
                             MsgBox(GetTranslate(False, "BODY", "ERROR") & vbCrLf & GetTranslate(False, "BODY", "FAILED2DELETE") & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
                             OkayToRecovery = False
@@ -1413,7 +1424,7 @@ ReadItAgain:
     End Sub
 
     ''' <summary>
-    ''' Saves the settings. Autostart writes "exe path protector1" or "exe path protector" under the
+    ''' Saves the settings. Autostart writes the quoted exe path and protector1 or protector under the
     ''' per-user Run key. Turning it off closes the running guard window by title and deletes the
     ''' value. BROKEN is saved as "" when prompts are on and "NO" when off, matching the Len test in
     ''' OriginalFileExists.
@@ -1428,11 +1439,11 @@ ReadItAgain:
         Try
             objKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             If CheckBox2.Checked Then
-                objKey.SetValue("Clean Startup", System.Windows.Forms.Application.ExecutablePath & " " & XXX)
+                objKey.SetValue("Clean Startup", """" & System.Windows.Forms.Application.ExecutablePath & """ " & XXX)
             Else
                 ' This title is the one Form1_Load gives the window in protector mode.
                 CloseWindowByTitle("Clean Startup protector")
-                objKey.DeleteValue("Clean Startup")
+                objKey.DeleteValue("Clean Startup", False)
             End If
             objKey.Close()
         Catch ex As Exception

@@ -90,7 +90,7 @@ Public Class AvalonTests
             Assert.True(Sandbox.Shown("Setup is complete\."))
             Sandbox.Click("Close")
             Sandbox.WaitUntil(Function() Not Sandbox.Running("cleanstartup.exe avalon_setup"))
-            Assert.Equal(Sandbox.Exe & " protector1", Box.GetValue(False, Sandbox.Run, "Clean Startup"))
+            Assert.Equal("""" & Sandbox.Exe & """ protector1", Box.GetValue(False, Sandbox.Run, "Clean Startup"))
             Assert.Contains("install" & vbTab, Received(Box))
             Assert.Equal("new.user@example.com" & vbLf, File.ReadAllText(Path.Combine(Box.Vendor, "subscribers.txt")))
         End Using
@@ -150,7 +150,7 @@ Public Class AvalonTests
             Assert.True(Sandbox.Shown(Saved))
             Sandbox.Click("Close")
             Assert.True(Screen.WaitForExit(10000))
-            Assert.Equal(Sandbox.Exe & " script_hidden_update", Box.GetValue(False, Sandbox.Run, "clesta-auto-update"))
+            Assert.Equal("""" & Sandbox.Exe & """ script_hidden_update", Box.GetValue(False, Sandbox.Run, "clesta-auto-update"))
             Assert.Equal("on", Box.Ini("clesta-settings.ini", "SETTINGS", "UPDATE-ON-PROGRAM-START"))
         End Using
     End Sub

@@ -150,7 +150,7 @@ Public Class MainWindowTests
             Sandbox.Click("Faster popups")
             Sandbox.Click("Offer to delete broken entries")
             Sandbox.Click("Apply")
-            Assert.True(Sandbox.WaitUntil(Function() Box.GetValue(False, Sandbox.Run, "Clean Startup") = Sandbox.Exe & " protector"))
+            Assert.True(Sandbox.WaitUntil(Function() Box.GetValue(False, Sandbox.Run, "Clean Startup") = """" & Sandbox.Exe & """ protector"))
             Assert.Equal({"YES", "NO"}, {Box.Ini("clesta-settings.ini", "SETTINGS", "FASTER"), Box.Ini("clesta-settings.ini", "SETTINGS", "BROKEN")})
             Assert.False(Guard.HasExited)
             Sandbox.Click("Settings")

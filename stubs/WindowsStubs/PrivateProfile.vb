@@ -39,7 +39,12 @@ Public Module PrivateProfile
                 Lines.Insert(Last + 1, Entry)
             End If
         End If
-        File.WriteAllLines(lpFileName, Lines)
+        Try
+            File.WriteAllLines(lpFileName, Lines)
+        Catch ex As Exception
+            ' As on Windows, a file that cannot be written gives 0, not an exception.
+            Return 0
+        End Try
         Return 1
     End Function
 
