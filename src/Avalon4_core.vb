@@ -13,7 +13,7 @@ Module Avalon4_core
         Public Right2left As Boolean
         Public AdminAccess As Boolean
 
-        Public XXX As String
+        Public SettingsFolder As String
         Public PCID As String
         Public OSversion As Integer
         Public UserName As String
@@ -294,11 +294,11 @@ Module Avalon4_core
         End If
     End Function
     Public Sub SaveSet(ByVal TheKey As String, ByVal TheValue As String)
-        WriteINI("SETTINGS", TheKey, TheValue, sf.XXX & "\clesta-settings.ini")
+        WriteINI("SETTINGS", TheKey, TheValue, sf.SettingsFolder & "\clesta-settings.ini")
     End Sub
     Public Function GetSet(ByVal ThyKey As String) As String
         Dim RValue As String
-        RValue = ReadINI("SETTINGS", ThyKey, sf.XXX & "\clesta-settings.ini", "")
+        RValue = ReadINI("SETTINGS", ThyKey, sf.SettingsFolder & "\clesta-settings.ini", "")
         Return RValue
 
     End Function
@@ -306,7 +306,7 @@ Module Avalon4_core
 
     '////////////////////////
     Public Sub RecordError(ByVal MyID As String, ByVal SysMessage As String)
-        Dim ErFile As String = sf.XXX & "\clesta-errors.ini"
+        Dim ErFile As String = sf.SettingsFolder & "\clesta-errors.ini"
         Dim ErCounterString As String
         Dim ErCounterInt As Integer
         Dim DupeCheck As Integer
@@ -574,7 +574,7 @@ Module Avalon4_core
     End Function
 
     Public Sub ReportErrors2Server()
-        Dim ErFile As String = sf.XXX & "\clesta-errors.ini"
+        Dim ErFile As String = sf.SettingsFolder & "\clesta-errors.ini"
         Dim ErCounterString, jMdata, jMmessage, IsDataSent As String
         Dim ErCounterInt As Integer
         Dim lngX As Integer
@@ -600,20 +600,20 @@ Module Avalon4_core
 
 #Region "initialize shared data"
     Public Sub Initialize_Avalon_System()
-        sf.XXX = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\clesta"
+        sf.SettingsFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\clesta"
         sf.InstalledForSec = InstallationTime()
         sf.PCID = GetPCID()
         sf.UserName = Environment.UserName
 
         Try
-            If Not CheckFolder(sf.XXX) Then My.Computer.FileSystem.CreateDirectory(sf.XXX)
+            If Not CheckFolder(sf.SettingsFolder) Then My.Computer.FileSystem.CreateDirectory(sf.SettingsFolder)
         Catch ex As Exception
 
         End Try
 
-        If Not CheckFolder(sf.XXX) Then
+        If Not CheckFolder(sf.SettingsFolder) Then
             RecordError("AVALON_INITIALIZE", "Failed to create XXX folder")
-            MsgBox("Failed to create folder" & vbCrLf & sf.XXX, MsgBoxStyle.Critical, "Clean Startup")
+            MsgBox("Failed to create folder" & vbCrLf & sf.SettingsFolder, MsgBoxStyle.Critical, "Clean Startup")
             End
         End If
         If My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then

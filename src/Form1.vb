@@ -196,10 +196,10 @@ Public Class Form1
             ListView1.Items(ListView1.Items.Count - 1).ToolTipText = i.ToString
         Next
         'filling icons
-        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.XXX & "\system.ini", "0")
+        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
         If Len(ErrorSTR) = 0 Then ErrorSTR = "0"
         TotalItems = CInt(Val(ErrorSTR)) 'total items
-        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.XXX & "\deleted.ini", "0")
+        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
         If Len(ErrorSTR) = 0 Then ErrorSTR = "0"
         TotalUnknownITEMS = CInt(Val(ErrorSTR)) 'total items
         XXX = ""
@@ -211,8 +211,8 @@ Public Class Form1
         If RunCleanup Then  'Checking for intruders block
             For i = 0 To TotalRecords
                 For ii = 0 To TotalItems
-                    If ReadINI("ITEM_" & ii.ToString, "VALUE", sf.XXX & "\system.ini", "") = SDatabase(i).ItemValue Then  'finally
-                        If ReadINI("ITEM_" & ii.ToString, "STATUS", sf.XXX & "\system.ini", "") = "DELETED" Then
+                    If ReadINI("ITEM_" & ii.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "") = SDatabase(i).ItemValue Then  'finally
+                        If ReadINI("ITEM_" & ii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "") = "DELETED" Then
                             'ADMIN check applies
                             If SDatabase(i).IsAdministrative And sf.AdminAccess = False And Not sf.OSversion = 5 Then
                                 Try
@@ -233,13 +233,13 @@ Public Class Form1
         For i = 0 To TotalRecords 
             XXX = ""
             For ii = 0 To TotalItems
-                If ReadINI("ITEM_" & ii.ToString, "VALUE", sf.XXX & "\system.ini", "") = SDatabase(i).ItemValue Then  'finally
-                    XXX = ReadINI("ITEM_" & ii.ToString, "STATUS", sf.XXX & "\system.ini", "")
-                    StopIfRunning = ReadINI("ITEM_" & ii.ToString, "STOP_IF_RUNNING", sf.XXX & "\system.ini", "")
+                If ReadINI("ITEM_" & ii.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "") = SDatabase(i).ItemValue Then  'finally
+                    XXX = ReadINI("ITEM_" & ii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "")
+                    StopIfRunning = ReadINI("ITEM_" & ii.ToString, "STOP_IF_RUNNING", sf.SettingsFolder & "\system.ini", "")
                     ' iii comes from the tooltip set when the rows were added, so it equals i
                     ' here.
                     iii = CInt(ListView1.Items(i).ToolTipText)
-                    ListView1.Items(iii).SubItems.Add(ReadINI("ITEM_" & ii.ToString, "COMMENTS", sf.XXX & "\system.ini", ""))
+                    ListView1.Items(iii).SubItems.Add(ReadINI("ITEM_" & ii.ToString, "COMMENTS", sf.SettingsFolder & "\system.ini", ""))
                 End If
             Next
             ' No ITEM_ matched the record's path. It goes to the unknown group, and its name is
@@ -293,32 +293,32 @@ Public Class Form1
                             DeletedList = DeletedList & SDatabase(i).ItemName & "}"
                             'backup to DELETED.ini
                             TotalUnknownITEMS = TotalUnknownITEMS + 1
-                            WriteINI("INFORMATION", "COUNT", TotalUnknownITEMS.ToString, sf.XXX & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "DATE", DateTime.Now.ToString, sf.XXX & "\deleted.ini")
+                            WriteINI("INFORMATION", "COUNT", TotalUnknownITEMS.ToString, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "DATE", DateTime.Now.ToString, sf.SettingsFolder & "\deleted.ini")
                             ' ORIGINAL holds the unexpanded command line; restore writes this text
                             ' back into the registry.
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ORIGINAL", SDatabase(i).OriginalCommandLine, sf.XXX & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "NAME", SDatabase(i).ItemName, sf.XXX & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "VALUE", SDatabase(i).ItemValue, sf.XXX & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ARGUMENTS", SDatabase(i).ItemArguments, sf.XXX & "\deleted.ini")
+                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ORIGINAL", SDatabase(i).OriginalCommandLine, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "NAME", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "VALUE", SDatabase(i).ItemValue, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ARGUMENTS", SDatabase(i).ItemArguments, sf.SettingsFolder & "\deleted.ini")
                             If SDatabase(i).IsAdministrative Then
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "YES", sf.XXX & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "YES", sf.SettingsFolder & "\deleted.ini")
                             Else
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "NO", sf.XXX & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "NO", sf.SettingsFolder & "\deleted.ini")
                             End If
                             ' PATH1 to PATH3 mean different things by TYPE. For REGISTRY they are
                             ' the root name, the subkey and the value name. For SHORTCUT, PATH1 is
                             ' the folder and PATH2 the file name. RestoreListDoubleClicked reads
                             ' them back the same way.
                             If SDatabase(i).RegistryTRUE_shortcutFALSE Then
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "REGISTRY", sf.XXX & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).RegistryKeyCULM.Name, sf.XXX & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemPath, sf.XXX & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH3", SDatabase(i).ItemName, sf.XXX & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "REGISTRY", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).RegistryKeyCULM.Name, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH3", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
                             Else
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "SHORTCUT", sf.XXX & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).ItemPath, sf.XXX & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemName, sf.XXX & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "SHORTCUT", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
 
                             End If
                         End If
@@ -834,13 +834,13 @@ SKIPPER:
             ' First run seeds system.ini with this program approved as ITEM_1 and COUNT 1. Its own
             ' Run value "path protector1" parses to that lowercased path, so the program never
             ' lists itself as unknown.
-            If CheckFile(sf.XXX & "\system.ini") = False Then
+            If CheckFile(sf.SettingsFolder & "\system.ini") = False Then
                 'first run
-                WriteINI("INFORMATION", "COUNT", "1", sf.XXX & "\system.ini")
-                WriteINI("ITEM_1", "STATUS", "APPROVED", sf.XXX & "\system.ini")
-                WriteINI("ITEM_1", "VALUE", LCase(System.Windows.Forms.Application.ExecutablePath), sf.XXX & "\system.ini")
-                WriteINI("ITEM_1", "COMMENTS", GetTranslate(False, "BODY", "LETITBE"), sf.XXX & "\system.ini")
-                WriteINI("ITEM_1", "STOP_IF_RUNNING", "NO", sf.XXX & "\system.ini")
+                WriteINI("INFORMATION", "COUNT", "1", sf.SettingsFolder & "\system.ini")
+                WriteINI("ITEM_1", "STATUS", "APPROVED", sf.SettingsFolder & "\system.ini")
+                WriteINI("ITEM_1", "VALUE", LCase(System.Windows.Forms.Application.ExecutablePath), sf.SettingsFolder & "\system.ini")
+                WriteINI("ITEM_1", "COMMENTS", GetTranslate(False, "BODY", "LETITBE"), sf.SettingsFolder & "\system.ini")
+                WriteINI("ITEM_1", "STOP_IF_RUNNING", "NO", sf.SettingsFolder & "\system.ini")
             End If
             ' All captions come from GetTranslate; the designer texts are placeholders only.
             Label4.Text = GetTranslate(False, "SCREEN1", "LABEL4")
@@ -935,7 +935,7 @@ ReadItAgain:
         Dim FileSize As IO.FileInfo
         'get REFORE number and call
         'go to look it up
-        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.XXX & "\system.ini", "0")
+        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
         If Len(ERRORcount) = 0 Then ERRORcount = "0"
         AdditionalINFO = CInt(Val(ERRORcount)) 'total items
         ' Both choices are cleared so an unknown entry opens with no status selected. CheckBox1 is
@@ -953,19 +953,19 @@ ReadItAgain:
                 For iii = 0 To AdditionalINFO
                     ' Every ITEM_ with the same VALUE is applied in turn, so the last match
                     ' decides what is shown.
-                    If ReadINI("ITEM_" & iii.ToString, "VALUE", sf.XXX & "\system.ini", "") = SDatabase(cii2).ItemValue Then 'FOUND... add comments
-                        If ReadINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", sf.XXX & "\system.ini", "") = "YES" Then
+                    If ReadINI("ITEM_" & iii.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "") = SDatabase(cii2).ItemValue Then 'FOUND... add comments
+                        If ReadINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", sf.SettingsFolder & "\system.ini", "") = "YES" Then
                             CheckBox1.Checked = True
                         Else
                             CheckBox1.Checked = False
                         End If
-                        If ReadINI("ITEM_" & iii.ToString, "STATUS", sf.XXX & "\system.ini", "") = "APPROVED" Then
+                        If ReadINI("ITEM_" & iii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "") = "APPROVED" Then
                             RadioButton1.Checked = True
                         End If
-                        If ReadINI("ITEM_" & iii.ToString, "STATUS", sf.XXX & "\system.ini", "") = "DELETED" Then
+                        If ReadINI("ITEM_" & iii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "") = "DELETED" Then
                             RadioButton2.Checked = True
                         End If
-                        TextBox1.Text = ReadINI("ITEM_" & iii.ToString, "COMMENTS", sf.XXX & "\system.ini", "")
+                        TextBox1.Text = ReadINI("ITEM_" & iii.ToString, "COMMENTS", sf.SettingsFolder & "\system.ini", "")
                     End If
                 Next
                 'draw ICON
@@ -1238,14 +1238,14 @@ ReadItAgain:
         COL_WIDTH = CInt(Int(ListView2.Width / 100 * 25) - 23)
         ListView2.Columns.Add(GetTranslate(False, "SCREEN1", "COLUMN1"), COL_WIDTH)
 
-        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.XXX & "\deleted.ini", "0")
+        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
         If Len(ERRORcount) = 0 Then ERRORcount = "0"
         DeletedItems = CInt(Val(ERRORcount)) 'total items
         If DeletedItems > 0 Then
             For kii = DeletedItems To 1 Step -1
-                ListView2.Items.Add(ReadINI("ITEM_" & kii.ToString, "DATE", sf.XXX & "\deleted.ini", ""))
-                ListView2.Items(ListView2.Items.Count - 1).SubItems.Add(ReadINI("ITEM_" & kii.ToString, "ORIGINAL", sf.XXX & "\deleted.ini", ""))
-                ListView2.Items(ListView2.Items.Count - 1).SubItems.Add(ReadINI("ITEM_" & kii.ToString, "NAME", sf.XXX & "\deleted.ini", ""))
+                ListView2.Items.Add(ReadINI("ITEM_" & kii.ToString, "DATE", sf.SettingsFolder & "\deleted.ini", ""))
+                ListView2.Items(ListView2.Items.Count - 1).SubItems.Add(ReadINI("ITEM_" & kii.ToString, "ORIGINAL", sf.SettingsFolder & "\deleted.ini", ""))
+                ListView2.Items(ListView2.Items.Count - 1).SubItems.Add(ReadINI("ITEM_" & kii.ToString, "NAME", sf.SettingsFolder & "\deleted.ini", ""))
                 ListView2.Items(ListView2.Items.Count - 1).ToolTipText = kii.ToString
             Next
         End If
@@ -1271,16 +1271,16 @@ ReadItAgain:
         For i = 0 To ListView2.Items.Count - 1
             If ListView2.Items(i).Selected Then
                 RecordNumberStr = ListView2.Items(i).ToolTipText
-                ItemValue = ReadINI("ITEM_" & RecordNumberStr.ToString, "ORIGINAL", sf.XXX & "\deleted.ini", "")
-                ItemType = ReadINI("ITEM_" & RecordNumberStr.ToString, "TYPE", sf.XXX & "\deleted.ini", "")
-                TempStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH1", sf.XXX & "\deleted.ini", "")
-                Path3str = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH2", sf.XXX & "\deleted.ini", "")
-                RecordNameStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH3", sf.XXX & "\deleted.ini", "")
+                ItemValue = ReadINI("ITEM_" & RecordNumberStr.ToString, "ORIGINAL", sf.SettingsFolder & "\deleted.ini", "")
+                ItemType = ReadINI("ITEM_" & RecordNumberStr.ToString, "TYPE", sf.SettingsFolder & "\deleted.ini", "")
+                TempStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH1", sf.SettingsFolder & "\deleted.ini", "")
+                Path3str = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH2", sf.SettingsFolder & "\deleted.ini", "")
+                RecordNameStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH3", sf.SettingsFolder & "\deleted.ini", "")
 
-                GetItemName = ReadINI("ITEM_" & RecordNumberStr.ToString, "NAME", sf.XXX & "\deleted.ini", "")
-                ItemPath = ReadINI("ITEM_" & RecordNumberStr.ToString, "VALUE", sf.XXX & "\deleted.ini", "")
-                ItemArguments = ReadINI("ITEM_" & RecordNumberStr.ToString, "ARGUMENTS", sf.XXX & "\deleted.ini", "")
-                ItemAdminStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "ADMIN", sf.XXX & "\deleted.ini", "")
+                GetItemName = ReadINI("ITEM_" & RecordNumberStr.ToString, "NAME", sf.SettingsFolder & "\deleted.ini", "")
+                ItemPath = ReadINI("ITEM_" & RecordNumberStr.ToString, "VALUE", sf.SettingsFolder & "\deleted.ini", "")
+                ItemArguments = ReadINI("ITEM_" & RecordNumberStr.ToString, "ARGUMENTS", sf.SettingsFolder & "\deleted.ini", "")
+                ItemAdminStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "ADMIN", sf.SettingsFolder & "\deleted.ini", "")
                 ' Relaunches elevated with no arguments and ends, so the user selects the entry
                 ' again in the elevated window.
                 If ItemAdminStr = "YES" And sf.AdminAccess = False And Not sf.OSversion = 5 Then
@@ -1301,15 +1301,15 @@ ReadItAgain:
                         Exit For
                     End If
                     'restore to SYSTEM.ini
-                    ERRORcount = ReadINI("INFORMATION", "COUNT", sf.XXX & "\system.ini", "0")
+                    ERRORcount = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
                     If Len(ERRORcount) = 0 Then ERRORcount = "0"
                     recordtotal = CInt(Val(ERRORcount)) 'total items
                     ' All matching items are set to APPROVED, not just the first, because the
                     ' classification pass uses the last match.
                     For i2 = 0 To recordtotal
-                        DeletedItem = ReadINI("ITEM_" & i2.ToString, "VALUE", sf.XXX & "\system.ini", "")
+                        DeletedItem = ReadINI("ITEM_" & i2.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "")
                         If DeletedItem = ItemPath Then
-                            WriteINI("ITEM_" & i2.ToString, "STATUS", "APPROVED", sf.XXX & "\system.ini")
+                            WriteINI("ITEM_" & i2.ToString, "STATUS", "APPROVED", sf.SettingsFolder & "\system.ini")
                         End If
                     Next
                     If ItemType = "REGISTRY" Then
@@ -1367,7 +1367,7 @@ ReadItAgain:
         Dim OKK As MsgBoxResult = MsgBox(GetTranslate(False, "BODY", "AREUSURE"), MsgBoxStyle.YesNo + MsgBoxStyle.Information)
         If OKK = vbYes Then
             Try
-                System.IO.File.Delete(sf.XXX & "\deleted.ini")
+                System.IO.File.Delete(sf.SettingsFolder & "\deleted.ini")
             Catch ex As Exception
                 RecordError("ERROR11", ex.Message.ToString)
             End Try
@@ -1535,7 +1535,7 @@ ReadItAgain:
         STATUS = ""
         If RadioButton1.Checked = True Then STATUS = "APPROVED"
         If RadioButton2.Checked = True Then STATUS = "DELETED"
-        ERRORcount = ReadINI("INFORMATION", "COUNT", sf.XXX & "\system.ini", "0")
+        ERRORcount = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
         If Len(ERRORcount) = 0 Then ERRORcount = "0"
         record = CInt(Val(ERRORcount)) 'total items
         If Len(STATUS) = 0 Then Exit Sub
@@ -1544,26 +1544,26 @@ ReadItAgain:
         For i = 0 To record
             ' Scans every item, so iii ends as the last matching ITEM_, the same one the
             ' classification pass reads its status from.
-            TempStr = ReadINI("ITEM_" & i.ToString, "VALUE", sf.XXX & "\system.ini", "")
+            TempStr = ReadINI("ITEM_" & i.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "")
             If TempStr = SDatabase(ii).ItemValue Then iii = i
         Next
         If iii > -1 Then 'overrite with new STATUS
-            WriteINI("ITEM_" & iii.ToString, "STATUS", STATUS, sf.XXX & "\system.ini")
-            WriteINI("ITEM_" & iii.ToString, "COMMENTS", TextBox1.Text, sf.XXX & "\system.ini")
-            If CheckBox1.Checked Then WriteINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", "YES", sf.XXX & "\system.ini") Else WriteINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", "NO", sf.XXX & "\system.ini")
+            WriteINI("ITEM_" & iii.ToString, "STATUS", STATUS, sf.SettingsFolder & "\system.ini")
+            WriteINI("ITEM_" & iii.ToString, "COMMENTS", TextBox1.Text, sf.SettingsFolder & "\system.ini")
+            If CheckBox1.Checked Then WriteINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", "YES", sf.SettingsFolder & "\system.ini") Else WriteINI("ITEM_" & iii.ToString, "STOP_IF_RUNNING", "NO", sf.SettingsFolder & "\system.ini")
         Else
             ' COUNT is written before the new item so item numbers stay contiguous from 1 to
             ' COUNT.
             record += 1
-            WriteINI("INFORMATION", "COUNT", record.ToString, sf.XXX & "\system.ini")
-            WriteINI("ITEM_" & record.ToString, "STATUS", STATUS, sf.XXX & "\system.ini")
-            WriteINI("ITEM_" & record.ToString, "VALUE", SDatabase(ii).ItemValue, sf.XXX & "\system.ini")
-            WriteINI("ITEM_" & record.ToString, "COMMENTS", TextBox1.Text, sf.XXX & "\system.ini")
-            If CheckBox1.Checked Then WriteINI("ITEM_" & record.ToString, "STOP_IF_RUNNING", "YES", sf.XXX & "\system.ini") Else WriteINI("ITEM_" & record.ToString, "STOP_IF_RUNNING", "NO", sf.XXX & "\system.ini")
+            WriteINI("INFORMATION", "COUNT", record.ToString, sf.SettingsFolder & "\system.ini")
+            WriteINI("ITEM_" & record.ToString, "STATUS", STATUS, sf.SettingsFolder & "\system.ini")
+            WriteINI("ITEM_" & record.ToString, "VALUE", SDatabase(ii).ItemValue, sf.SettingsFolder & "\system.ini")
+            WriteINI("ITEM_" & record.ToString, "COMMENTS", TextBox1.Text, sf.SettingsFolder & "\system.ini")
+            If CheckBox1.Checked Then WriteINI("ITEM_" & record.ToString, "STOP_IF_RUNNING", "YES", sf.SettingsFolder & "\system.ini") Else WriteINI("ITEM_" & record.ToString, "STOP_IF_RUNNING", "NO", sf.SettingsFolder & "\system.ini")
             If SDatabase(ii).IsAdministrative Then
-                WriteINI("ITEM_" & record.ToString, "ADMIN", "YES", sf.XXX & "\system.ini")
+                WriteINI("ITEM_" & record.ToString, "ADMIN", "YES", sf.SettingsFolder & "\system.ini")
             Else
-                WriteINI("ITEM_" & record.ToString, "ADMIN", "NO", sf.XXX & "\system.ini")
+                WriteINI("ITEM_" & record.ToString, "ADMIN", "NO", sf.SettingsFolder & "\system.ini")
             End If
         End If
         ShowWin(2)
