@@ -119,7 +119,7 @@ Public Class Form1
     ''' Counts idle popup ticks once there is nothing left to report. After ten such ticks the timer
     ''' stops and the tray icon hides.
     ''' </summary>
-    Dim AviVi As Integer = 0
+    Dim IdleTicks As Integer = 0
     ''' <summary>
     ''' Rebuilds SDatabase from both startup folders and five Run-type keys, fills ListView1, and
     ''' groups each row by its STATUS in system.ini. With RunCleanup True (protector mode only) it
@@ -129,11 +129,11 @@ Public Class Form1
     Private Sub ReadStartRecords(ByVal RunCleanup As Boolean)
         Dim i, ii, iii As Integer
         Dim S_Source As String
-        Dim Flagis As Boolean
-        Dim ErrorSTR As String
+        Dim IsDeleted As Boolean
+        Dim CountString As String
         Dim TotalItems As Integer
-        Dim TotalUnknownITEMS As Integer
-        Dim XXX As String
+        Dim DeletedCount As Integer
+        Dim ItemStatus As String
         Dim StopIfRunning As String
         Dim COL_WIDTH As Integer
         Dim RegShell2 As Microsoft.Win32.RegistryKey
@@ -196,13 +196,13 @@ Public Class Form1
             ListView1.Items(ListView1.Items.Count - 1).ToolTipText = i.ToString
         Next
         'filling icons
-        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
-        If Len(ErrorSTR) = 0 Then ErrorSTR = "0"
-        TotalItems = CInt(Val(ErrorSTR)) 'total items
-        ErrorSTR = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
-        If Len(ErrorSTR) = 0 Then ErrorSTR = "0"
-        TotalUnknownITEMS = CInt(Val(ErrorSTR)) 'total items
-        XXX = ""
+        CountString = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
+        If Len(CountString) = 0 Then CountString = "0"
+        TotalItems = CInt(Val(CountString)) 'total items
+        CountString = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
+        If Len(CountString) = 0 Then CountString = "0"
+        DeletedCount = CInt(Val(CountString)) 'total items
+        ItemStatus = ""
         StopIfRunning = ""
         ' Pre-pass before anything is deleted. If any record matched to a DELETED item is
         ' administrative and elevation is needed, it relaunches through elevate_privileges.exe,
@@ -231,10 +231,10 @@ Public Class Form1
         ' whose VALUE matches supplies the STATUS and STOP_IF_RUNNING, and every match adds its
         ' COMMENTS as a further sub-item.
         For i = 0 To TotalRecords 
-            XXX = ""
+            ItemStatus = ""
             For ii = 0 To TotalItems
                 If ReadINI("ITEM_" & ii.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "") = SDatabase(i).ItemValue Then  'finally
-                    XXX = ReadINI("ITEM_" & ii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "")
+                    ItemStatus = ReadINI("ITEM_" & ii.ToString, "STATUS", sf.SettingsFolder & "\system.ini", "")
                     StopIfRunning = ReadINI("ITEM_" & ii.ToString, "STOP_IF_RUNNING", sf.SettingsFolder & "\system.ini", "")
                     ' iii comes from the tooltip set when the rows were added, so it equals i
                     ' here.
@@ -244,20 +244,20 @@ Public Class Form1
             Next
             ' No ITEM_ matched the record's path. It goes to the unknown group, and its name is
             ' queued for a warning balloon.
-            If Len(XXX) = 0 Then
+            If Len(ItemStatus) = 0 Then
                 ListView1.Items(i).Group = ListView1.Groups.Item(1)
                 TotalUnknown = TotalUnknown + 1 'remind about UNKNOWN
                 UnknownList = UnknownList & SDatabase(i).ItemName & "}"
             Else
                 ' A STATUS other than APPROVED or DELETED leaves the row without a group.
-                If XXX = "APPROVED" Then ListView1.Items(i).Group = ListView1.Groups.Item(2)
-                If XXX = "DELETED" Then
+                If ItemStatus = "APPROVED" Then ListView1.Items(i).Group = ListView1.Groups.Item(2)
+                If ItemStatus = "DELETED" Then
                     ListView1.Items(i).Group = ListView1.Groups.Item(0)
                     If RunCleanup Then
                         'IS TARGETED
                         'stop IF RUNNING
                         'delete the clever
-                        Flagis = True
+                        IsDeleted = True
                         If SDatabase(i).RegistryTRUE_shortcutFALSE Then
                             Try
                                 ' The stored root is a key object, so its Name selects which root
@@ -273,7 +273,7 @@ Public Class Form1
                                 RegShell2.Close()
                             Catch ex As Exception
                                 If RegShell2 IsNot Nothing Then RegShell2.Close()
-                                Flagis = False
+                                IsDeleted = False
                                 TotalErrors = TotalErrors + 1
                                 ErrorsList = ErrorsList & SDatabase(i).ItemName & ": " & GetTranslate(False, "BODY", "FAILED2DELETE") & vbCrLf & vbCrLf & ex.Message & "}"
                             End Try
@@ -283,42 +283,42 @@ Public Class Form1
                                 ' not the program it points to.
                                 System.IO.File.Delete(SDatabase(i).ItemPath & "\" & SDatabase(i).ItemName)
                             Catch ex As Exception
-                                Flagis = False
+                                IsDeleted = False
                                 TotalErrors = Totalerrors + 1
                                 ErrorsList = ErrorsList & SDatabase(i).ItemName & ": " & GetTranslate(False, "BODY", "FAILED2DELETE") & vbCrLf & vbCrLf & ex.Message & "}"
                             End Try
                         End If
-                        If Flagis Then
+                        If IsDeleted Then
                             TotalDeleted += 1
                             DeletedList = DeletedList & SDatabase(i).ItemName & "}"
                             'backup to DELETED.ini
-                            TotalUnknownITEMS = TotalUnknownITEMS + 1
-                            WriteINI("INFORMATION", "COUNT", TotalUnknownITEMS.ToString, sf.SettingsFolder & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "DATE", DateTime.Now.ToString, sf.SettingsFolder & "\deleted.ini")
+                            DeletedCount = DeletedCount + 1
+                            WriteINI("INFORMATION", "COUNT", DeletedCount.ToString, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & DeletedCount.ToString, "DATE", DateTime.Now.ToString, sf.SettingsFolder & "\deleted.ini")
                             ' ORIGINAL holds the unexpanded command line; restore writes this text
                             ' back into the registry.
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ORIGINAL", SDatabase(i).OriginalCommandLine, sf.SettingsFolder & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "NAME", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "VALUE", SDatabase(i).ItemValue, sf.SettingsFolder & "\deleted.ini")
-                            WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ARGUMENTS", SDatabase(i).ItemArguments, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & DeletedCount.ToString, "ORIGINAL", SDatabase(i).OriginalCommandLine, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & DeletedCount.ToString, "NAME", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & DeletedCount.ToString, "VALUE", SDatabase(i).ItemValue, sf.SettingsFolder & "\deleted.ini")
+                            WriteINI("ITEM_" & DeletedCount.ToString, "ARGUMENTS", SDatabase(i).ItemArguments, sf.SettingsFolder & "\deleted.ini")
                             If SDatabase(i).IsAdministrative Then
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "YES", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "ADMIN", "YES", sf.SettingsFolder & "\deleted.ini")
                             Else
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "ADMIN", "NO", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "ADMIN", "NO", sf.SettingsFolder & "\deleted.ini")
                             End If
                             ' PATH1 to PATH3 mean different things by TYPE. For REGISTRY they are
                             ' the root name, the subkey and the value name. For SHORTCUT, PATH1 is
                             ' the folder and PATH2 the file name. RestoreListDoubleClicked reads
                             ' them back the same way.
                             If SDatabase(i).RegistryTRUE_shortcutFALSE Then
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "REGISTRY", sf.SettingsFolder & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).RegistryKeyCULM.Name, sf.SettingsFolder & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH3", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "TYPE", "REGISTRY", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "PATH1", SDatabase(i).RegistryKeyCULM.Name, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "PATH2", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "PATH3", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
                             Else
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "TYPE", "SHORTCUT", sf.SettingsFolder & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH1", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
-                                WriteINI("ITEM_" & TotalUnknownITEMS.ToString, "PATH2", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "TYPE", "SHORTCUT", sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "PATH1", SDatabase(i).ItemPath, sf.SettingsFolder & "\deleted.ini")
+                                WriteINI("ITEM_" & DeletedCount.ToString, "PATH2", SDatabase(i).ItemName, sf.SettingsFolder & "\deleted.ini")
 
                             End If
                         End If
@@ -365,8 +365,8 @@ Public Class Form1
     ''' arguments. It unwraps rundll32 launches, resolves the path through OriginalFileExists, and
     ''' appends a record for each value that resolves. Values that do not resolve are skipped.
     ''' </summary>
-    Private Sub ReadRegHelper(ByVal xxx As Microsoft.Win32.RegistryKey, ByVal KeyIs As String, ByVal IsItAdminResource As Boolean)
-        Dim LaunchExist As Boolean
+    Private Sub ReadRegHelper(ByVal RootKey As Microsoft.Win32.RegistryKey, ByVal KeyIs As String, ByVal IsItAdminResource As Boolean)
+        Dim IsRunDLL32 As Boolean
         Dim SpaceFixed As Boolean
         Dim LaunchTrimmedLocation As String
         Dim TempStr As String = ""
@@ -378,7 +378,7 @@ Public Class Form1
         Try
             ' OpenSubKey returns Nothing for a key that does not exist, so GetValueNames throws.
             ' The catch records the error and leaves this key with no records.
-            regShell = xxx.OpenSubKey(KeyIs, False)
+            regShell = RootKey.OpenSubKey(KeyIs, False)
             RegistryRecords = regShell.GetValueNames
             For Each RecordName In RegistryRecords
                 If RecordName <> "" Then COUNTER += 1
@@ -443,15 +443,15 @@ Public Class Form1
                             Next
                             ArgumentsINFOtoSAVE = Mid(ArgumentsINFOtoSAVE, 2, Len(ArgumentsINFOtoSAVE))
                         End If
-                        LaunchExist = True
+                        IsRunDLL32 = True
                     Else
-                        LaunchExist = False
+                        IsRunDLL32 = False
                     End If
                     ' A "~" marks an 8.3 short name, which is expanded so the path compares equal
                     ' to the long form.
                     If InStr(FilenameLocation4running, "~") > 0 Then FilenameLocation4running = ToLongPathName(FilenameLocation4running)
                     'BEFORE SAVING - WE NEED TO CHECK IF FILE EXIST OR REPLACE IF IT IS REG
-                    FilenameLocation4running = OriginalFileExists(FilenameLocation4running, xxx.Name & "\" & KeyIs & "\" & RecordName, FilenameLocation4running) 'Gives back repaired Path
+                    FilenameLocation4running = OriginalFileExists(FilenameLocation4running, RootKey.Name & "\" & KeyIs & "\" & RecordName, FilenameLocation4running) 'Gives back repaired Path
                     If Len(FilenameLocation4running) > 0 Then
                         'SAVE RECORD
                         TotalRecords = TotalRecords + 1
@@ -464,8 +464,8 @@ Public Class Form1
                         ' matches, since Button2 stores ItemValue as it is.
                         SDatabase(TotalRecords).ItemValue = LCase(FilenameLocation4running)
                         SDatabase(TotalRecords).ItemArguments = ArgumentsINFOtoSAVE
-                        SDatabase(TotalRecords).RegistryKeyCULM = xxx
-                        SDatabase(TotalRecords).IsRunDLL32 = LaunchExist
+                        SDatabase(TotalRecords).RegistryKeyCULM = RootKey
+                        SDatabase(TotalRecords).IsRunDLL32 = IsRunDLL32
                         SDatabase(TotalRecords).OriginalCommandLine = LaunchTrimmedLocation
                         SDatabase(TotalRecords).EXEupper = GetFileName(FilenameLocation4running)
                         SDatabase(TotalRecords).IsAdministrative = IsItAdminResource
@@ -486,29 +486,29 @@ Public Class Form1
     ''' caller says so; both callers pass False.
     ''' </summary>
     Private Sub ReadShortcutsHelper(ByVal PathWAS As String, ByVal IsItAdminResource As Boolean)
-        Dim XXXX As System.IO.FileInfo()
+        Dim Files As System.IO.FileInfo()
         Dim item As System.IO.FileInfo
         Dim LaunchTrimmedLocation, ArgumentsINFOtoSAVE, ValueREADout As String
-        Dim LaunchExist As Boolean
+        Dim IsRunDLL32 As Boolean
         Dim FLocation(100) As String
-        Dim counterZZ As Integer
+        Dim FileCount As Integer
         LaunchTrimmedLocation = ""
         If CheckFolder(PathWAS) = False Then Exit Sub
-        XXXX = Nothing
+        Files = Nothing
         Try
             Dim di As New IO.DirectoryInfo(PathWAS)
-            XXXX = di.GetFiles("*.*")
+            Files = di.GetFiles("*.*")
         Catch ex As Exception
             RecordError("ERROR4", ex.Message.ToString)
         End Try
-        counterZZ = 0
-        For Each item In XXXX
+        FileCount = 0
+        For Each item In Files
             If LCase(item.Name) = "desktop.ini" Then
             Else
-                counterZZ += 1
+                FileCount += 1
             End If
         Next
-        For Each item In XXXX
+        For Each item In Files
             ' desktop.ini holds folder display settings, not a startup program.
             If LCase(item.Name) = "desktop.ini" Then GoTo SKIPPER
             ' Both values come from WScript.Shell, which loads the shortcut once per call.
@@ -538,9 +538,9 @@ Public Class Form1
                     Next
                     ArgumentsINFOtoSAVE = Mid(ArgumentsINFOtoSAVE, 2, Len(ArgumentsINFOtoSAVE))
                 End If
-                LaunchExist = True
+                IsRunDLL32 = True
             Else
-                LaunchExist = False
+                IsRunDLL32 = False
             End If
             ' The second argument is the shortcut file, so agreeing to remove a broken entry
             ' deletes that .lnk file.
@@ -554,7 +554,7 @@ Public Class Form1
                 SDatabase(TotalRecords).ItemName = item.Name
                 SDatabase(TotalRecords).ItemValue = LCase(LaunchTrimmedLocation)
                 SDatabase(TotalRecords).ItemArguments = ArgumentsINFOtoSAVE
-                SDatabase(TotalRecords).IsRunDLL32 = LaunchExist
+                SDatabase(TotalRecords).IsRunDLL32 = IsRunDLL32
                 SDatabase(TotalRecords).OriginalCommandLine = ValueREADout
                 SDatabase(TotalRecords).EXEupper = GetFileName(LaunchTrimmedLocation)
                 SDatabase(TotalRecords).IsAdministrative = IsItAdminResource
@@ -619,7 +619,7 @@ SKIPPER:
     ''' after offering to delete the broken entry described by ItemPath.
     ''' </summary>
     Private Function OriginalFileExists(ByVal FileIs As String, ByVal ItemPath As String, ByVal ItemValue As String) As String
-        Dim XXX() As String
+        Dim PathParts() As String
         Dim RegShell2 As Microsoft.Win32.RegistryKey
         Dim RecordNameIs As String
         OriginalFileExists = ""
@@ -656,8 +656,8 @@ SKIPPER:
                                 ' "HKEY_CURRENT_USER\Soft\Run\Foo" (length 30) the length is 30 -
                                 ' 3 - 19 = 8, giving "Soft\Run". The LOCAL_MACHINE prefix is one
                                 ' character longer, hence 20.
-                                XXX = Split(ItemPath, "\")
-                                RecordNameIs = XXX(UBound(XXX))
+                                PathParts = Split(ItemPath, "\")
+                                RecordNameIs = PathParts(UBound(PathParts))
                                 If InStr(ItemPath, "HKEY_CURRENT_USER", CompareMethod.Binary) > 0 Then
                                     RegShell2 = Registry.CurrentUser.OpenSubKey(Mid(ItemPath, 19, Len(ItemPath) - Len(RecordNameIs) - 19), True)
                                 Else
@@ -811,8 +811,8 @@ SKIPPER:
         ' AppliedDPI 120 is 125% scaling, and both sizes are scaled by 1.25: 780 × 1.25 = 975 and
         ' 520 × 1.25 = 650.
         If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", "AppliedDPI", "0") = "120" Then
-            Width = Int(975)
-            Height = Int(650)
+            Width = 975
+            Height = 650
         Else
             Width = 780   '97.5
             Height = 520  '65
@@ -904,7 +904,7 @@ ReadItAgain:
                 End If
                 If TotalUnknown > 0 Or TotalDeleted > 0 Or TotalErrors > 0 Then
                     'popupping
-                    AviVi = 0
+                    IdleTicks = 0
                     NotifyIcon1.Icon = Icon
                     NotifyIcon1.Visible = True
                     NotifyIcon1.Text = "Clean Startup"
@@ -930,14 +930,14 @@ ReadItAgain:
     ''' file's icon, size, dates and version fields go into ListView3.
     ''' </summary>
     Private Sub ListView1_MouseDoubleClick1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView1.MouseDoubleClick
-        Dim AdditionalINFO, ii, iii, cii2, COL_WIDTH As Integer
+        Dim TotalItems, ii, iii, cii2, COL_WIDTH As Integer
         Dim ICONinfo As SHFILEINFO
         Dim FileSize As IO.FileInfo
         'get REFORE number and call
         'go to look it up
-        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
-        If Len(ERRORcount) = 0 Then ERRORcount = "0"
-        AdditionalINFO = CInt(Val(ERRORcount)) 'total items
+        Dim CountString As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
+        If Len(CountString) = 0 Then CountString = "0"
+        TotalItems = CInt(Val(CountString)) 'total items
         ' Both choices are cleared so an unknown entry opens with no status selected. CheckBox1 is
         ' enabled only when RadioButton2 becomes checked.
         RadioButton1.Checked = False
@@ -950,7 +950,7 @@ ReadItAgain:
                 Label2.Text = SDatabase(cii2).ItemName
                 Label9.Text = SDatabase(cii2).EXEupper
                 TextBox1.Text = ""
-                For iii = 0 To AdditionalINFO
+                For iii = 0 To TotalItems
                     ' Every ITEM_ with the same VALUE is applied in turn, so the last match
                     ' decides what is shown.
                     If ReadINI("ITEM_" & iii.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "") = SDatabase(cii2).ItemValue Then 'FOUND... add comments
@@ -1075,12 +1075,12 @@ ReadItAgain:
     ''' decreased. For "A}B}" with a count of 2, B is shown first and then A.
     ''' </summary>
     Private Sub ProcessPopups_TICKER()
-        Dim KORNEVO() As String
+        Dim Names() As String
         ' Nothing is left to report. After ten more quiet ticks the timer stops and the icon
         ' hides. Argument 0 exists here because the timer is started only in protector mode.
         If TotalUnknown < 1 And TotalDeleted < 1 And TotalErrors < 1 And Remind2reboot < 1 Then
-            If AviVi < 10 Then
-                AviVi += 1
+            If IdleTicks < 10 Then
+                IdleTicks += 1
                 Exit Sub
             End If
             ProcessPopups.Enabled = False
@@ -1094,9 +1094,9 @@ ReadItAgain:
                     NotifyIcon1.BalloonTipText = Replace(GetTranslate(False, "BODY", "UNKNOWNITEMS2"), "%X%", TotalUnknown)
                     TotalUnknown = 0
                 Else
-                    KORNEVO = UnknownList.Split("}")
+                    Names = UnknownList.Split("}")
                     NotifyIcon1.BalloonTipIcon = ToolTipIcon.Warning
-                    NotifyIcon1.BalloonTipTitle = KORNEVO(TotalUnknown - 1)
+                    NotifyIcon1.BalloonTipTitle = Names(TotalUnknown - 1)
                     NotifyIcon1.BalloonTipText = GetTranslate(False, "BODY", "UNKNOWNITEM")
                     TotalUnknown = TotalUnknown - 1
                 End If
@@ -1109,9 +1109,9 @@ ReadItAgain:
                         NotifyIcon1.BalloonTipText = Replace(GetTranslate(False, "BODY", "DELETEDITEMS2"), "%X%", TotalDeleted)
                         TotalDeleted = 0
                     Else
-                        KORNEVO = DeletedList.Split("}")
+                        Names = DeletedList.Split("}")
                         NotifyIcon1.BalloonTipIcon = ToolTipIcon.Info
-                        NotifyIcon1.BalloonTipTitle = KORNEVO(TotalDeleted - 1)
+                        NotifyIcon1.BalloonTipTitle = Names(TotalDeleted - 1)
                         NotifyIcon1.BalloonTipText = GetTranslate(False, "BODY", "DELETEDITEM")
                         TotalDeleted = TotalDeleted - 1
                     End If
@@ -1124,10 +1124,10 @@ ReadItAgain:
                             NotifyIcon1.BalloonTipText = Replace(GetTranslate(False, "BODY", "ERROR2"), "%X%", TotalErrors) & " " & GetTranslate(False, "BODY", "FAILED2DELETE")
                             TotalErrors = 0
                         Else
-                            KORNEVO = ErrorsList.Split("}")
+                            Names = ErrorsList.Split("}")
                             NotifyIcon1.BalloonTipIcon = ToolTipIcon.Error
                             NotifyIcon1.BalloonTipTitle = GetTranslate(False, "BODY", "ERROR")
-                            NotifyIcon1.BalloonTipText = KORNEVO(TotalErrors - 1)
+                            NotifyIcon1.BalloonTipText = Names(TotalErrors - 1)
                             TotalErrors = TotalErrors - 1
                         End If
                         If TotalErrors = 0 Then ErrorsList = ""
@@ -1177,16 +1177,16 @@ ReadItAgain:
         Panel2.Parent = Me
         Panel3.Parent = Me
         Panel4.Parent = Me
-        Dim TopIssue As Integer = 10
-        Dim LeftIssue As Integer = 175
-        Panel1.Top = TopIssue
-        Panel1.Left = LeftIssue
-        Panel2.Top = TopIssue
-        Panel2.Left = LeftIssue
-        Panel3.Top = TopIssue
-        Panel3.Left = LeftIssue
-        Panel4.Top = TopIssue
-        Panel4.Left = LeftIssue
+        Dim PanelTop As Integer = 10
+        Dim PanelLeft As Integer = 175
+        Panel1.Top = PanelTop
+        Panel1.Left = PanelLeft
+        Panel2.Top = PanelTop
+        Panel2.Left = PanelLeft
+        Panel3.Top = PanelTop
+        Panel3.Left = PanelLeft
+        Panel4.Top = PanelTop
+        Panel4.Left = PanelLeft
         If sf.Right2left Then
             Panel1.RightToLeft = Windows.Forms.RightToLeft.Yes
             Panel2.RightToLeft = Windows.Forms.RightToLeft.Yes
@@ -1238,9 +1238,9 @@ ReadItAgain:
         COL_WIDTH = CInt(Int(ListView2.Width / 100 * 25) - 23)
         ListView2.Columns.Add(GetTranslate(False, "SCREEN1", "COLUMN1"), COL_WIDTH)
 
-        Dim ERRORcount As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
-        If Len(ERRORcount) = 0 Then ERRORcount = "0"
-        DeletedItems = CInt(Val(ERRORcount)) 'total items
+        Dim CountString As String = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\deleted.ini", "0")
+        If Len(CountString) = 0 Then CountString = "0"
+        DeletedItems = CInt(Val(CountString)) 'total items
         If DeletedItems > 0 Then
             For kii = DeletedItems To 1 Step -1
                 ListView2.Items.Add(ReadINI("ITEM_" & kii.ToString, "DATE", sf.SettingsFolder & "\deleted.ini", ""))
@@ -1259,26 +1259,26 @@ ReadItAgain:
     Private Sub RestoreListDoubleClicked()
         Dim i, i2, recordtotal As Integer
         Dim RecordNumberStr, RecordNameStr As String
-        Dim TempStr, ItemType, ItemPath, ItemValue As String
-        Dim Path3str As String
+        Dim Path1Str, ItemType, ProgramPath, OriginalCommandLine As String
+        Dim Path2Str As String
         Dim GetItemName As String
         Dim ItemArguments As String
-        Dim OkaySTR As String
+        Dim Answer As MsgBoxResult
         Dim OkayToRecovery As Boolean = True
-        Dim ERRORcount As String
+        Dim CountString As String
         Dim DeletedItem As String
         Dim ItemAdminStr As String
         For i = 0 To ListView2.Items.Count - 1
             If ListView2.Items(i).Selected Then
                 RecordNumberStr = ListView2.Items(i).ToolTipText
-                ItemValue = ReadINI("ITEM_" & RecordNumberStr.ToString, "ORIGINAL", sf.SettingsFolder & "\deleted.ini", "")
+                OriginalCommandLine = ReadINI("ITEM_" & RecordNumberStr.ToString, "ORIGINAL", sf.SettingsFolder & "\deleted.ini", "")
                 ItemType = ReadINI("ITEM_" & RecordNumberStr.ToString, "TYPE", sf.SettingsFolder & "\deleted.ini", "")
-                TempStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH1", sf.SettingsFolder & "\deleted.ini", "")
-                Path3str = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH2", sf.SettingsFolder & "\deleted.ini", "")
+                Path1Str = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH1", sf.SettingsFolder & "\deleted.ini", "")
+                Path2Str = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH2", sf.SettingsFolder & "\deleted.ini", "")
                 RecordNameStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "PATH3", sf.SettingsFolder & "\deleted.ini", "")
 
                 GetItemName = ReadINI("ITEM_" & RecordNumberStr.ToString, "NAME", sf.SettingsFolder & "\deleted.ini", "")
-                ItemPath = ReadINI("ITEM_" & RecordNumberStr.ToString, "VALUE", sf.SettingsFolder & "\deleted.ini", "")
+                ProgramPath = ReadINI("ITEM_" & RecordNumberStr.ToString, "VALUE", sf.SettingsFolder & "\deleted.ini", "")
                 ItemArguments = ReadINI("ITEM_" & RecordNumberStr.ToString, "ARGUMENTS", sf.SettingsFolder & "\deleted.ini", "")
                 ItemAdminStr = ReadINI("ITEM_" & RecordNumberStr.ToString, "ADMIN", sf.SettingsFolder & "\deleted.ini", "")
                 ' Relaunches elevated with no arguments and ends, so the user selects the entry
@@ -1291,24 +1291,24 @@ ReadItAgain:
                     End Try
                     End
                 End If
-                OkaySTR = MsgBox(GetTranslate(False, "BODY", "AREUSURE") & vbCrLf & vbCrLf & ItemValue, MsgBoxStyle.YesNo + MsgBoxStyle.Information)
-                If OkaySTR = vbYes Then
+                Answer = MsgBox(GetTranslate(False, "BODY", "AREUSURE") & vbCrLf & vbCrLf & OriginalCommandLine, MsgBoxStyle.YesNo + MsgBoxStyle.Information)
+                If Answer = vbYes Then
                     OkayToRecovery = True
-                    ' ItemPath here holds VALUE, the resolved program path. When it is missing,
+                    ' ProgramPath here holds VALUE, the resolved program path. When it is missing,
                     ' the message is shown and the remaining selected rows are not processed.
-                    If Not CheckFile(ItemPath) Then
-                        MsgBox(GetTranslate(False, "BODY", "NOASSOCIATE") & vbCrLf & vbCrLf & ItemPath, MsgBoxStyle.Exclamation)
+                    If Not CheckFile(ProgramPath) Then
+                        MsgBox(GetTranslate(False, "BODY", "NOASSOCIATE") & vbCrLf & vbCrLf & ProgramPath, MsgBoxStyle.Exclamation)
                         Exit For
                     End If
                     'restore to SYSTEM.ini
-                    ERRORcount = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
-                    If Len(ERRORcount) = 0 Then ERRORcount = "0"
-                    recordtotal = CInt(Val(ERRORcount)) 'total items
+                    CountString = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
+                    If Len(CountString) = 0 Then CountString = "0"
+                    recordtotal = CInt(Val(CountString)) 'total items
                     ' All matching items are set to APPROVED, not just the first, because the
                     ' classification pass uses the last match.
                     For i2 = 0 To recordtotal
                         DeletedItem = ReadINI("ITEM_" & i2.ToString, "VALUE", sf.SettingsFolder & "\system.ini", "")
-                        If DeletedItem = ItemPath Then
+                        If DeletedItem = ProgramPath Then
                             WriteINI("ITEM_" & i2.ToString, "STATUS", "APPROVED", sf.SettingsFolder & "\system.ini")
                         End If
                     Next
@@ -1317,13 +1317,13 @@ ReadItAgain:
                             ' PATH1 picks the root, PATH2 is the subkey and PATH3 the value name.
                             ' The restored data is ORIGINAL, the unexpanded text read before
                             ' deletion.
-                            If TempStr = "HKEY_CURRENT_USER" Then
-                                regShell = regKeyCU.OpenSubKey(Path3str, True)
+                            If Path1Str = "HKEY_CURRENT_USER" Then
+                                regShell = regKeyCU.OpenSubKey(Path2Str, True)
                             End If
-                            If TempStr = "HKEY_LOCAL_MACHINE" Then
-                                regShell = regKeyLM.OpenSubKey(Path3str, True)
+                            If Path1Str = "HKEY_LOCAL_MACHINE" Then
+                                regShell = regKeyLM.OpenSubKey(Path2Str, True)
                             End If
-                            regShell.SetValue(RecordNameStr, ItemValue)
+                            regShell.SetValue(RecordNameStr, OriginalCommandLine)
                             regShell.Close()
                         Catch ex As Exception
                             MsgBox(GetTranslate(False, "BODY", "ERROR") & vbCrLf & GetTranslate(False, "BODY", "FAILED2DELETE") & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
@@ -1336,8 +1336,8 @@ ReadItAgain:
                             Dim MyShortcut As IWshRuntimeLibrary.IWshShortcut
                             ' Recreates the .lnk at PATH1\PATH2, pointing at the resolved program
                             ' with the saved arguments; Save writes the file.
-                            MyShortcut = WshShell.CreateShortcut(TempStr & "\" & Path3str)
-                            MyShortcut.TargetPath = ItemPath
+                            MyShortcut = WshShell.CreateShortcut(Path1Str & "\" & Path2Str)
+                            MyShortcut.TargetPath = ProgramPath
                             MyShortcut.Arguments = ItemArguments
                             MyShortcut.Save()
                         Catch ex As Exception
@@ -1389,22 +1389,22 @@ ReadItAgain:
     ''' BROKEN is stored inverted: empty means the prompt is on.
     ''' </summary>
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim XXX As String = ""
+        Dim RunValue As String = ""
 
 
         Try
             Dim objKey As RegistryKey
             objKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", False)
-            XXX = objKey.GetValue("Clean Startup")
+            RunValue = objKey.GetValue("Clean Startup")
             objKey.Close()
         Catch ex As Exception
             RecordError("ERROR12", ex.Message.ToString)
         End Try
 
 
-        If Len(XXX) > 0 Then CheckBox2.Checked = True
+        If Len(RunValue) > 0 Then CheckBox2.Checked = True
 
-        If InStr(XXX, "protector1") > 0 Then
+        If InStr(RunValue, "protector1") > 0 Then
             RadioButton3.Checked = True
         Else
             RadioButton4.Checked = True
@@ -1432,14 +1432,14 @@ ReadItAgain:
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
 
         Dim objKey As RegistryKey
-        Dim XXX As String
-        XXX = "protector1"
-        If RadioButton3.Checked Then XXX = "protector1"
-        If RadioButton4.Checked Then XXX = "protector"
+        Dim GuardMode As String
+        GuardMode = "protector1"
+        If RadioButton3.Checked Then GuardMode = "protector1"
+        If RadioButton4.Checked Then GuardMode = "protector"
         Try
             objKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             If CheckBox2.Checked Then
-                objKey.SetValue("Clean Startup", """" & System.Windows.Forms.Application.ExecutablePath & """ " & XXX)
+                objKey.SetValue("Clean Startup", """" & System.Windows.Forms.Application.ExecutablePath & """ " & GuardMode)
             Else
                 ' This title is the one Form1_Load gives the window in protector mode.
                 CloseWindowByTitle("Clean Startup protector")
@@ -1529,15 +1529,15 @@ ReadItAgain:
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim iii, record, i, ii As Integer
-        Dim STATUS, ERRORcount, TempStr As String
+        Dim STATUS, CountString, TempStr As String
         ' Beeps and saves nothing when neither choice is selected.
         If RadioButton1.Checked = False And RadioButton2.Checked = False Then Beep() : Exit Sub
         STATUS = ""
         If RadioButton1.Checked = True Then STATUS = "APPROVED"
         If RadioButton2.Checked = True Then STATUS = "DELETED"
-        ERRORcount = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
-        If Len(ERRORcount) = 0 Then ERRORcount = "0"
-        record = CInt(Val(ERRORcount)) 'total items
+        CountString = ReadINI("INFORMATION", "COUNT", sf.SettingsFolder & "\system.ini", "0")
+        If Len(CountString) = 0 Then CountString = "0"
+        record = CInt(Val(CountString)) 'total items
         If Len(STATUS) = 0 Then Exit Sub
         ii = CInt(Val(Label1.Text)) 'selected ITEM was stored at Label1
         iii = -1 'empty
