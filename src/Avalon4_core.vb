@@ -256,12 +256,12 @@ Module Avalon4_core
 
     Public Sub CloseWindowByTitle(ByVal WindowTitleIS As String)
         On Error Resume Next
-        Dim hey, hProc, PID As Integer
-        hey = FindWindow(vbNullString, WindowTitleIS)
-        If hey = 0 Then
+        Dim hWnd, hProc, PID As Integer
+        hWnd = FindWindow(vbNullString, WindowTitleIS)
+        If hWnd = 0 Then
         Else
             PID = Nothing
-            GetWindowThreadProcessId(hey, PID)
+            GetWindowThreadProcessId(hWnd, PID)
             If PID = 0 Then Exit Sub
             hProc = OpenProcess(SYNCHRONIZE Or PROCESS_TERMINATE, 0, PID)
             If hProc = 0 Then Exit Sub
@@ -297,9 +297,7 @@ Module Avalon4_core
         WriteINI("SETTINGS", TheKey, TheValue, sf.SettingsFolder & "\clesta-settings.ini")
     End Sub
     Public Function GetSet(ByVal ThyKey As String) As String
-        Dim RValue As String
-        RValue = ReadINI("SETTINGS", ThyKey, sf.SettingsFolder & "\clesta-settings.ini", "")
-        Return RValue
+        Return ReadINI("SETTINGS", ThyKey, sf.SettingsFolder & "\clesta-settings.ini", "")
 
     End Function
 
@@ -648,7 +646,7 @@ Module Avalon4_core
         If Len(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Milerex.com", "clesta-aff", "")) > 0 Then
             sf.AffiliateID = psDecrypt(CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Milerex.com", "clesta-aff", "")), sf.PCID)
         Else
-            If Len("") > 0 Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Milerex.com", "clesta-aff", psEncrypt("", sf.PCID))
+            If Len(Affiliate2set) > 0 Then My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Milerex.com", "clesta-aff", psEncrypt(Affiliate2set, sf.PCID))
             sf.AffiliateID = ""
         End If
 
@@ -708,11 +706,11 @@ Module Avalon4_core
             i = 1
             Do
                 ReportErrors2Server()
-                Avalon4_core2.ReportCIP2server()
+                ReportCIP2server()
                 Dim VV As String = Talk2server("version", "")
                 If InStr(VV, "=ok=") > 0 Then
                     VV = VV.Split(CChar("|"))(1)
-                    If VV <> "1.07" Then Shell("""" & Application.StartupPath & "\" & System.IO.Path.GetFileName(Application.ExecutablePath) & """ avalon_visible_update", AppWinStyle.NormalFocus)
+                    If VV <> Program_Version Then Shell("""" & Application.StartupPath & "\" & System.IO.Path.GetFileName(Application.ExecutablePath) & """ avalon_visible_update", AppWinStyle.NormalFocus)
                     SaveSet("RECENT-UPDATE", UnixTime(DateTime.UtcNow).ToString)
                     Exit Do
                 Else
@@ -723,7 +721,7 @@ Module Avalon4_core
         ElseIf whichSub = "script_remove" Then
             Talk2server("remove", "")
             DestroyShortcuts()
-            Avalon4_core2.RemoveProgram()
+            RemoveProgram()
         End If
         Application.Exit()
     End Sub
@@ -736,7 +734,7 @@ Module Avalon4_core
         AvalonLaunchModeSetup = False
         If whichForm = "avalon_setup" Then
             AvalonLaunchModeSetup = True
-            Avalon4_core2.InstallProgram()
+            InstallProgram()
         End If
 
 

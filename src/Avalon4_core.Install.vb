@@ -1,4 +1,4 @@
-Module Avalon4_core2
+Partial Module Avalon4_core
     Public Sub InstallProgram()
         Try
             Dim registrykey As Microsoft.Win32.RegistryKey
@@ -33,11 +33,10 @@ Module Avalon4_core2
     End Sub
 
     Public Sub ReportCIP2server()
-        Dim otvet As String
         ' A 1920 by 1080 screen sends ScreenResolution&details2=1920x1080.
-        otvet = Talk2server("cip", "ScreenResolution&details2=" & Screen.PrimaryScreen.Bounds.Width & "x" & Screen.PrimaryScreen.Bounds.Height)
+        Talk2server("cip", "ScreenResolution&details2=" & Screen.PrimaryScreen.Bounds.Width & "x" & Screen.PrimaryScreen.Bounds.Height)
         ' Sends 0 when AppliedDPI is absent.
-        otvet = Talk2server("cip", "DPI&details2=" & My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", "AppliedDPI", "0"))
+        Talk2server("cip", "DPI&details2=" & My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", "AppliedDPI", "0"))
 
     End Sub
 
