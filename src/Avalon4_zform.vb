@@ -1,6 +1,6 @@
 Public Class Avalon4_zform
 
-  Dim IsNewVersionFound As String
+  Dim NewVersionFile As String
   Dim NewVersionFileSize As String
   Dim _WebClient As New Net.WebClient
   Dim RemindToInstallUpdatesMinutes As Integer
@@ -131,7 +131,7 @@ Public Class Avalon4_zform
       PictureBox3.Left = PictureBox3.Left - 1
     End If
 
-    If PictureBox3.Left < (Int(PictureBox3.Width - Me.Width) * -1) + 10 Then
+    If PictureBox3.Left < ((PictureBox3.Width - Me.Width) * -1) + 10 Then
       AnimationMove = True
     End If
 
@@ -157,21 +157,21 @@ Public Class Avalon4_zform
     Panel1.Visible = True
     Application.DoEvents()
 
-    Dim LockedSettings As New IO.DirectoryInfo(Application.StartupPath & "\AvalonLanguages")
-    Dim filz() As IO.FileInfo
-    filz = LockedSettings.GetFiles("*.ini")
+    Dim LanguagesFolder As New IO.DirectoryInfo(Application.StartupPath & "\AvalonLanguages")
+    Dim LanguageFiles() As IO.FileInfo
+    LanguageFiles = LanguagesFolder.GetFiles("*.ini")
     Dim file As IO.FileInfo
     Dim ItemNum As Integer
     Dim GoodName As String
 
-    For Each file In filz
+    For Each file In LanguageFiles
 
       GoodName = Mid(file.Name, 1, Len(file.Name) - Len(file.Extension))
 
       If CheckFile(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg") Then
         ItemNum = ItemNum + 1
-        ImageList1.Images.Add(GoodName.ToString, Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg")))
-        ListView1.Items.Add(GoodName, GoodName.ToString)
+        ImageList1.Images.Add(GoodName, Image.FromStream(IO.File.OpenRead(Application.StartupPath & "\AvalonLanguages\" & GoodName & ".jpg")))
+        ListView1.Items.Add(GoodName, GoodName)
         If GetSet("LANG-CHOOSEN") <> "Yes" Then
 
           If ReadINI("CHARSET", "ISO2", Application.StartupPath & "\AvalonLanguages\" & GoodName & ".ini", "") = System.Globalization.CultureInfo.CurrentCulture.TwoLetterISOLanguageName Then
@@ -507,8 +507,8 @@ Public Class Avalon4_zform
 
   Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
-    If CheckFile(IsNewVersionFound) Then
-      IO.File.Delete(IsNewVersionFound)
+    If CheckFile(NewVersionFile) Then
+      IO.File.Delete(NewVersionFile)
     End If
 
     Application.Exit()
@@ -519,8 +519,8 @@ Public Class Avalon4_zform
 
     Me.Visible = False
 
-    If CheckFile(IsNewVersionFound) Then
-      Process.Start(IsNewVersionFound)
+    If CheckFile(NewVersionFile) Then
+      Process.Start(NewVersionFile)
     End If
 
     Application.DoEvents()
@@ -548,8 +548,8 @@ Public Class Avalon4_zform
       IO.File.Delete(NewFile)
       AddHandler _WebClient.DownloadFileCompleted, AddressOf _DownloadFileCompleted
       AddHandler _WebClient.DownloadProgressChanged, AddressOf _DownloadProgressChanged
-      _WebClient.DownloadFileAsync(New Uri(IsNewVersionFound), NewFile & ".exe")
-      IsNewVersionFound = NewFile & ".exe"
+      _WebClient.DownloadFileAsync(New Uri(NewVersionFile), NewFile & ".exe")
+      NewVersionFile = NewFile & ".exe"
     Catch ex As Exception
       RecordError("FAILED_DOWNLOAD_UPDATE", ex.Message.ToString)
       Panel888run("")
@@ -559,7 +559,7 @@ Public Class Avalon4_zform
 
   Private Sub _DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
 
-    If (Not e.Cancelled) AndAlso e.Error Is Nothing AndAlso CLng(NewVersionFileSize) = My.Computer.FileSystem.GetFileInfo(IsNewVersionFound).Length Then
+    If (Not e.Cancelled) AndAlso e.Error Is Nothing AndAlso CLng(NewVersionFileSize) = My.Computer.FileSystem.GetFileInfo(NewVersionFile).Length Then
 
       Panel7run()
 
@@ -582,7 +582,7 @@ Public Class Avalon4_zform
     ProgressBar1.Value = e.ProgressPercentage
   End Sub
 
-  Private Sub _XXXcancel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button6.Click
+  Private Sub CancelDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button6.Click
     DownloadManuallyCancelled = True
     _WebClient.CancelAsync()
   End Sub
@@ -653,24 +653,24 @@ Public Class Avalon4_zform
       Panel6.Visible = True
       Application.DoEvents()
 
-      Dim X11 As String = X.Split("|")(2)
-      Dim X2 As String = X11.Split("/")(0) & " " & GetTranslate(True, "UPDATE", "UPD-MONTH" & Int(X11.Split("/")(1)).ToString) & " 20" & X11.Split("/")(2)
+      Dim ServerDate As String = X.Split("|")(2)
+      Dim DateText As String = ServerDate.Split("/")(0) & " " & GetTranslate(True, "UPDATE", "UPD-MONTH" & Int(ServerDate.Split("/")(1)).ToString) & " 20" & ServerDate.Split("/")(2)
       Label17.Text = Replace(Label17.Text, "%SERVER-SIZE%", Format(((X.Split("|")(4)) / 1024) / 1024, "##,##0.00").ToString & " Mb")
 
-      Label17.Text = Replace(Label17.Text, "%SERVER-DATE%", X2)
+      Label17.Text = Replace(Label17.Text, "%SERVER-DATE%", DateText)
       Label17.Text = Replace(Label17.Text, "%SERVER-VER%", X.Split("|")(1))
-      Label17.Text = Replace(Label17.Text, "%YOUR-VER%", "1.07")
+      Label17.Text = Replace(Label17.Text, "%YOUR-VER%", Program_Version)
 
-      If X.Split("|")(1) = "1.07" Then
+      If X.Split("|")(1) = Program_Version Then
         Label16.Text = GetTranslate(True, "UPDATE", "NO-NEW-VERSION")
         Panel6next.Text = GetTranslate(True, "COMMON", "CLOSE-BUTTON")
-        IsNewVersionFound = ""
+        NewVersionFile = ""
         Button2.Visible = False
 
       Else
         Label16.Text = GetTranslate(True, "UPDATE", "NEW-VERSION-FOUND")
         Panel6next.Text = GetTranslate(True, "COMMON", "NEXTBUTTON")
-        IsNewVersionFound = X.Split("|")(3)
+        NewVersionFile = X.Split("|")(3)
         NewVersionFileSize = X.Split("|")(4)
         PictureBox1.Image = New System.Drawing.Bitmap(IO.File.OpenRead(Application.StartupPath & "\AvalonGraphics\update1.jpg"))
       End If
@@ -688,7 +688,7 @@ Public Class Avalon4_zform
   End Sub
 
   Private Sub Panel6next_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel6next.Click
-    If Len(IsNewVersionFound) = 0 Then
+    If Len(NewVersionFile) = 0 Then
       Application.Exit()
     Else
       Panel3run()
