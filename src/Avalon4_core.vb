@@ -531,7 +531,6 @@ Module Avalon4_core
         Return VV
     End Function
     Public Function Talk2server(ByVal DoIt As String, ByVal Details As String) As String
-        Dim VV As String = ""
         Dim BaseURL As String = GetCommonWEBurl()
         If DoIt = "version" Then
             Return Talk2ServerHelper("version", "")
@@ -568,7 +567,7 @@ Module Avalon4_core
         ElseIf DoIt = "afterinstall" Then
             Return BaseURL & "&do=afterinstall"
         End If
-        Return VV
+        Return ""
     End Function
 
     Public Sub ReportErrors2Server()

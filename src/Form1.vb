@@ -771,11 +771,11 @@ SKIPPER:
             ' Pre-filled to the fixed lengths declared for marshalling.
             shfi.szDisplayName = New [String](Chr(0), MAX_PATH)
             shfi.szTypeName = New [String](Chr(0), 80)
-            Dim hImg As IntPtr = SHGetFileInfo(strFileName, _
+            SHGetFileInfo(strFileName, _
                0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_SMALLICON)
             bmp = Icon.FromHandle(shfi.hIcon).ToBitmap()
             DestroyIcon(shfi.hIcon)
-            ImageList1.Images.Add(strFileName.ToString, bmp)
+            ImageList1.Images.Add(strFileName, bmp)
         Catch ex As Exception
             RecordError("ERROR8", ex.Message.ToString)
         End Try
@@ -974,7 +974,7 @@ ReadItAgain:
                     ICONinfo = New SHFILEINFO()
                     ICONinfo.szDisplayName = New [String](Chr(0), MAX_PATH)
                     ICONinfo.szTypeName = New [String](Chr(0), 80)
-                    Dim hImg As IntPtr = SHGetFileInfo(SDatabase(cii2).ItemValue _
+                    SHGetFileInfo(SDatabase(cii2).ItemValue _
                             , 0, ICONinfo, Marshal.SizeOf(ICONinfo), SHGFI_ICON)
 
                     PictureBox1.Image = Icon.FromHandle(ICONinfo.hIcon).ToBitmap()
